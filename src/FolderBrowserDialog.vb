@@ -21,6 +21,12 @@ Public Class FolderBrowserDialog
 
     End Function 'ShowDialog
 
+    Protected Overrides Function RunDialog(ByVal hwndOwner As IntPtr) As Boolean
+
+        Return m_dialog.ShowDialog() = DialogResult.OK
+
+    End Function 'RunDialog
+
     Public Overrides Sub Reset()
 
         m_dialog.Reset()

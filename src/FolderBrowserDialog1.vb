@@ -87,8 +87,8 @@ Friend Class FolderBrowserDialog1
       '   Loop through and add the child folder nodes
       For Each currentSubFolder In System.IO.Directory.GetDirectories(path)
          currentTreeNode = New TreeNode()
-         ' Keeps the text after the last backslash, so "\Storage Card\Data" gives "Data".
-         currentTreeNode.Text = currentSubFolder.Substring((currentSubFolder.LastIndexOf("\") + 1), currentSubFolder.Length - currentSubFolder.LastIndexOf("\") - 1)
+         ' Keeps the text after the last backslash or slash, so "\Storage Card\Data" gives "Data".
+         currentTreeNode.Text = currentSubFolder.Substring((currentSubFolder.LastIndexOfAny("\/".ToCharArray()) + 1), currentSubFolder.Length - currentSubFolder.LastIndexOfAny("\/".ToCharArray()) - 1)
          currentDirectory = New System.IO.DirectoryInfo(currentSubFolder)
 
          'Set icon index based on directory type

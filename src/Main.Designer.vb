@@ -56,6 +56,13 @@ Partial Class Main
         Me.ToolStripStatusLabel1 = New System.Windows.Forms.StatusBar
         Me.MenuItem6 = New System.Windows.Forms.MenuItem
         Me.MenuItem7 = New System.Windows.Forms.MenuItem
+        Me.TurbidityWipesToolStripMenuItem = New System.Windows.Forms.MenuItem
+        Me.AutoShutDownTimeToolStripMenuItem = New System.Windows.Forms.MenuItem
+        Me.DOWarmupTimeToolStripMenuItem = New System.Windows.Forms.MenuItem
+        Me.CircWarmupTimeToolStripMenuItem = New System.Windows.Forms.MenuItem
+        Me.ExportAllFiles = New System.Windows.Forms.MenuItem
+        Me.SetLogFileNameToolStripMenuItem = New System.Windows.Forms.MenuItem
+        Me.SetExportFileLocationToolStripMenuItem = New System.Windows.Forms.MenuItem
         Me.SuspendLayout()
         '
         'mainMenu1
@@ -77,6 +84,7 @@ Partial Class Main
         Me.MenuItem1.MenuItems.Add(Me.MenuItem3)
         Me.MenuItem1.MenuItems.Add(Me.MenuItem4)
         Me.MenuItem1.MenuItems.Add(Me.MenuItem5)
+        Me.MenuItem1.MenuItems.Add(Me.SetExportFileLocationToolStripMenuItem)
         Me.MenuItem1.Text = "PDA"
         '
         'SetSnapshotLocation
@@ -126,6 +134,12 @@ Partial Class Main
         Me.MenuItem2.MenuItems.Add(Me.Manta2VersionToolStripMenuItem)
         Me.MenuItem2.MenuItems.Add(Me.MenuItem6)
         Me.MenuItem2.MenuItems.Add(Me.MenuItem7)
+        Me.MenuItem2.MenuItems.Add(Me.TurbidityWipesToolStripMenuItem)
+        Me.MenuItem2.MenuItems.Add(Me.AutoShutDownTimeToolStripMenuItem)
+        Me.MenuItem2.MenuItems.Add(Me.DOWarmupTimeToolStripMenuItem)
+        Me.MenuItem2.MenuItems.Add(Me.CircWarmupTimeToolStripMenuItem)
+        Me.MenuItem2.MenuItems.Add(Me.ExportAllFiles)
+        Me.MenuItem2.MenuItems.Add(Me.SetLogFileNameToolStripMenuItem)
         Me.MenuItem2.Text = "Manta2"
         '
         'ManageMantaFilesToolStripMenuItem
@@ -251,6 +265,34 @@ Partial Class Main
         '
         Me.MenuItem7.Text = "Del Custom Param..."
         '
+        'TurbidityWipesToolStripMenuItem
+        '
+        Me.TurbidityWipesToolStripMenuItem.Text = "Turbidity Wipes..."
+        '
+        'AutoShutDownTimeToolStripMenuItem
+        '
+        Me.AutoShutDownTimeToolStripMenuItem.Text = "Auto Shutdown Time..."
+        '
+        'DOWarmupTimeToolStripMenuItem
+        '
+        Me.DOWarmupTimeToolStripMenuItem.Text = "DO Warmup Time..."
+        '
+        'CircWarmupTimeToolStripMenuItem
+        '
+        Me.CircWarmupTimeToolStripMenuItem.Text = "Circ Warmup Time..."
+        '
+        'ExportAllFiles
+        '
+        Me.ExportAllFiles.Text = "Export All Files..."
+        '
+        'SetLogFileNameToolStripMenuItem
+        '
+        Me.SetLogFileNameToolStripMenuItem.Text = "Set Log File..."
+        '
+        'SetExportFileLocationToolStripMenuItem
+        '
+        Me.SetExportFileLocationToolStripMenuItem.Text = "Export Folder..."
+        '
         'Main
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
@@ -304,5 +346,12 @@ Partial Class Main
     Friend WithEvents MenuItem5 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem6 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem7 As System.Windows.Forms.MenuItem
+    Friend WithEvents TurbidityWipesToolStripMenuItem As System.Windows.Forms.MenuItem
+    Friend WithEvents AutoShutDownTimeToolStripMenuItem As System.Windows.Forms.MenuItem
+    Friend WithEvents DOWarmupTimeToolStripMenuItem As System.Windows.Forms.MenuItem
+    Friend WithEvents CircWarmupTimeToolStripMenuItem As System.Windows.Forms.MenuItem
+    Friend WithEvents ExportAllFiles As System.Windows.Forms.MenuItem
+    Friend WithEvents SetLogFileNameToolStripMenuItem As System.Windows.Forms.MenuItem
+    Friend WithEvents SetExportFileLocationToolStripMenuItem As System.Windows.Forms.MenuItem
 
 End Class

@@ -731,14 +731,14 @@ Public Class Main
                 receivingFiles = False
                 Exit Sub
             End If
-            If SaveFileDialog1.FileName.LastIndexOf("\") <> -1 Then
-                savedFileName = SaveFileDialog1.FileName.Substring((SaveFileDialog1.FileName.LastIndexOf("\") + 1))
+            If SaveFileDialog1.FileName.LastIndexOfAny("\/".ToCharArray()) <> -1 Then
+                savedFileName = SaveFileDialog1.FileName.Substring((SaveFileDialog1.FileName.LastIndexOfAny("\/".ToCharArray()) + 1))
             Else
                 savedFileName = SaveFileDialog1.FileName
             End If
             ' The chosen folder becomes the export folder. Later files in the list are saved there
             ' under their own names.
-            savedSettings.exportFolderLocation = SaveFileDialog1.FileName.Substring(0, SaveFileDialog1.FileName.LastIndexOf("\"))
+            savedSettings.exportFolderLocation = SaveFileDialog1.FileName.Substring(0, SaveFileDialog1.FileName.LastIndexOfAny("\/".ToCharArray()))
         End If
         If ((Not (savedSettings.exportFolderLocation = Nothing)) AndAlso (savedSettings.exportFolderLocation.Length > 0)) Then
             PathName = (savedSettings.exportFolderLocation + ("\" + savedFileName))
@@ -1678,7 +1678,7 @@ Public Class Main
         Return False
     End Function
 
-    Private Sub SetExportFileLocation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub SetExportFileLocation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetExportFileLocationToolStripMenuItem.Click
         Try
             SetExportFileLocation(savedSettings.exportFolderLocation)
         Catch exc As Exception
@@ -1821,7 +1821,7 @@ Public Class Main
 
     End Sub
 
-    Private Sub SetLogFileNameToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub SetLogFileNameToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetLogFileNameToolStripMenuItem.Click
         Dim x As DialogResult
         newMantaLogFormShowing = True
 
@@ -1931,7 +1931,7 @@ Public Class Main
 #Region "Settings Items"
 
 
-    Private Sub AutoShutDownTimeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AutoShutDownTimeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AutoShutDownTimeToolStripMenuItem.Click
         Try
             Dim t As DateTime
             t = savedSettings.TimeUntilShutdown
@@ -1945,7 +1945,7 @@ Public Class Main
         End Try
     End Sub
 
-    Private Sub DOWarmupTimeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DOWarmupTimeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DOWarmupTimeToolStripMenuItem.Click
         Try
             Dim t As DateTime
             t = savedSettings.DOWarmupTime
@@ -1957,7 +1957,7 @@ Public Class Main
         End Try
     End Sub
 
-    Private Sub CircWarmupTimeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CircWarmupTimeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CircWarmupTimeToolStripMenuItem.Click
         Try
             Dim t As DateTime
             t = savedSettings.CircWarmupTime
@@ -2165,7 +2165,7 @@ Public Class Main
 
 #End Region
 
-    Private Sub ExportAllFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ExportAllFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportAllFiles.Click
         Try
             FileForm.exportAll = True
             showFileForm()
@@ -2222,7 +2222,7 @@ Public Class Main
 
 
 #Region "Manta 2 Functions"
-    Private Sub TurbidityWipesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TurbidityWipesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TurbidityWipesToolStripMenuItem.Click
         If loggingIsOn = True Then
             If MessageBox.Show("Changing Turbidity settings will affect the active log file and snapshot file.  Continue?", "Logging is Active", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = DialogResult.No Then
                 Exit Sub

@@ -59,11 +59,11 @@ Public Class SSFileForm
             Dim boo As Boolean = SaveFileDialog1.ShowDialog = DialogResult.OK
             If boo Then
                 ' A full path is kept as given, and its export folder is everything before the
-                ' last backslash, so "\Storage\a.csv" gives "\Storage". A bare name is placed
+                ' last backslash or slash, so "\Storage\a.csv" gives "\Storage". A bare name is placed
                 ' under "\My Documents".
-                If SaveFileDialog1.FileName.LastIndexOf("\") <> -1 Then
+                If SaveFileDialog1.FileName.LastIndexOfAny("\/".ToCharArray()) <> -1 Then
                     Main.savedSettings.SnapshotFileLocation = SaveFileDialog1.FileName
-                    Main.savedSettings.exportFolderLocation = SaveFileDialog1.FileName.Substring(0, SaveFileDialog1.FileName.LastIndexOf("\"))
+                    Main.savedSettings.exportFolderLocation = SaveFileDialog1.FileName.Substring(0, SaveFileDialog1.FileName.LastIndexOfAny("\/".ToCharArray()))
                 Else
                     Main.savedSettings.SnapshotFileLocation = "\My Documents\" + SaveFileDialog1.FileName
                     Main.savedSettings.exportFolderLocation = "\My Documents"

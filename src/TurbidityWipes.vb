@@ -22,6 +22,10 @@ Public Class TurbidityWipes
         Me.Close()
     End Sub
 
+    Private Sub NumberButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click, Button2.Click, Button3.Click, Button4.Click, Button5.Click, Button6.Click
+        ColorCurrentButton(CType(sender, Button).Text)
+    End Sub
+
     Sub ColorCurrentButton(ByVal sender As String)
         Try
             For Each ctl As Control In Me.Controls

@@ -133,14 +133,14 @@ Public Class ViewFile
                 Exit Sub
             End If
             'trim name down
-            If (SaveFileDialog1.FileName.LastIndexOf("\") <> -1) Then
-                parsedFileName = SaveFileDialog1.FileName.Substring(SaveFileDialog1.FileName.LastIndexOf("\") + 1)
+            If (SaveFileDialog1.FileName.LastIndexOfAny("\/".ToCharArray()) <> -1) Then
+                parsedFileName = SaveFileDialog1.FileName.Substring(SaveFileDialog1.FileName.LastIndexOfAny("\/".ToCharArray()) + 1)
             Else
                 parsedFileName = SaveFileDialog1.FileName
             End If
             Main.stringOfFilesToGet = parsedFileName
             Main.savedFileName = parsedFileName
-            Main.savedSettings.exportFolderLocation = SaveFileDialog1.FileName.Substring(0, SaveFileDialog1.FileName.LastIndexOf("\"))
+            Main.savedSettings.exportFolderLocation = SaveFileDialog1.FileName.Substring(0, SaveFileDialog1.FileName.LastIndexOfAny("\/".ToCharArray()))
 
             ' Saves the table as shown, including padding headers and the "..." row, not the
             ' source file.

@@ -1,0 +1,144 @@
+Imports System.Threading
+
+''' <summary>
+''' One session for all tests: a socat pty pair, the probe stand-in on one end and the program's
+''' default Main form on the other, run on a UI thread of its own. Forms are reached on that thread
+''' (default instances are per thread) through OnUi.
+''' </summary>
+Public Class ProbeSession
+    Implements IDisposable
+
+    Public ReadOnly RunFolder As String = Path.Combine(Path.GetTempPath(), "calriren-" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly StateFolder As String
+    Public ReadOnly ExportFolder As String
+    Public Main As CalriRen.Main
+    Private socat As Process
+    Private probe As Process
+    Private uiThread As Thread
+
+    Public Sub New()
+        StateFolder = Path.Combine(RunFolder, "state")
+        ExportFolder = Path.Combine(RunFolder, "export")
+        Directory.CreateDirectory(ExportFolder)
+        CopyFolder(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "state"), StateFolder)
+        Directory.CreateDirectory("/My Documents")
+        File.Delete("/My Documents/gps.txt")
+        File.WriteAllText("/My Documents/comsettings.txt", RunFolder & "/COM1" & vbCrLf)
+        File.WriteAllText("/My Documents/settings.txt", "ScrollInterval=1" & vbLf & "exportFolderLocation=" & ExportFolder & vbLf)
+        socat = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & RunFolder & "/COM1 pty,raw,echo=0,link=" & RunFolder & "/PROBE1") With {.UseShellExecute = False})
+        WaitFor(Function() File.Exists(RunFolder & "/PROBE1") And File.Exists(RunFolder & "/COM1"), 10)
+        StartProbe()
+        Dim ready As New ManualResetEvent(False)
+        uiThread = New Thread(Sub()
+                                  Main = CalriRen.My.MyProject.Forms.Main
+                                  AddHandler Main.Shown, Sub() ready.Set()
+                                  Application.Run(Main)
+                              End Sub)
+        uiThread.SetApartmentState(ApartmentState.STA)
+        uiThread.IsBackground = True
+        uiThread.Start()
+        ready.WaitOne(30000)
+        WaitUntil(Function() Main.ToolStripStatusLabel1.Text.StartsWith("SS: "), 90)
+    End Sub
+
+    Public Sub StartProbe()
+        probe = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Probe.exe") & """ " & RunFolder & "/PROBE1 " & StateFolder) With {.UseShellExecute = False})
+    End Sub
+
+    Public Sub StopProbe()
+        probe.Kill()
+        probe.WaitForExit()
+    End Sub
+
+    ''' <summary>Runs work on the UI thread and returns its result.</summary>
+    Public Function OnUi(Of T)(ByVal work As Func(Of T)) As T
+        Return CType(Main.Invoke(work), T)
+    End Function
+
+    Public Sub OnUi(ByVal work As Action)
+        Main.Invoke(work)
+    End Sub
+
+    ''' <summary>Starts work on the UI thread without waiting, for clicks that open a modal dialog.</summary>
+    Public Sub Post(ByVal work As Action)
+        Main.BeginInvoke(work)
+    End Sub
+
+    ''' <summary>Waits until the condition, checked on the UI thread, holds; fails after the timeout.</summary>
+    Public Sub WaitUntil(ByVal condition As Func(Of Boolean), ByVal seconds As Integer)
+        WaitFor(Function() OnUi(condition), seconds)
+    End Sub
+
+    ''' <summary>The open form of that type, on the UI thread, once it is shown.</summary>
+    Public Function WaitForForm(Of T As Form)(ByVal seconds As Integer) As T
+        Dim found As T = Nothing
+        WaitUntil(Function()
+                      For Each f As Form In Application.OpenForms
+                          If TypeOf f Is T AndAlso f.Visible Then
+                              found = CType(f, T)
+                              Return True
+                          End If
+                      Next
+                      Return False
+                  End Function, seconds)
+        Return found
+    End Function
+
+    ''' <summary>Answers the open message box with the button of that text and returns its message.</summary>
+    Public Function AnswerMessageBox(ByVal buttonText As String, ByVal seconds As Integer) As String
+        Dim message As String = ""
+        WaitUntil(Function()
+                      For Each f As Form In Application.OpenForms
+                          If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
+                              message = CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
+                              For Each c As Control In f.Controls
+                                  If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = buttonText Then
+                                      CType(c, Button).PerformClick()
+                                      Return True
+                                  End If
+                              Next
+                          End If
+                      Next
+                      Return False
+                  End Function, seconds)
+        Return message
+    End Function
+
+    Public Shared Sub WaitFor(ByVal condition As Func(Of Boolean), ByVal seconds As Integer)
+        Dim deadline As DateTime = DateTime.Now.AddSeconds(seconds)
+        Do Until condition()
+            If DateTime.Now > deadline Then
+                Throw New TimeoutException("Condition not met in " & seconds & " s")
+            End If
+            Thread.Sleep(100)
+        Loop
+    End Sub
+
+    Private Shared Sub CopyFolder(ByVal source As String, ByVal target As String)
+        Directory.CreateDirectory(target)
+        For Each f As String In Directory.GetFiles(source)
+            File.Copy(f, Path.Combine(target, Path.GetFileName(f)))
+        Next
+        For Each d As String In Directory.GetDirectories(source)
+            CopyFolder(d, Path.Combine(target, Path.GetFileName(d)))
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            OnUi(Sub() Main.Close())
+        Catch ex As Exception
+        End Try
+        For Each p As Process In New Process() {probe, socat}
+            Try
+                If Not p.HasExited Then p.Kill()
+            Catch ex As Exception
+            End Try
+        Next
+    End Sub
+End Class
+
+<CollectionDefinition("Probe")>
+Public Class ProbeCollection
+    Implements ICollectionFixture(Of ProbeSession)
+End Class
