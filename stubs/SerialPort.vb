@@ -1,7 +1,7 @@
-' Stand-in for one behaviour of System.IO.Ports.SerialPort: Mono's SerialPort never raises
-' DataReceived on Linux, and a pseudo-terminal has no modem lines for DTR. This class inherits the
-' real port, raises DataReceived itself when bytes are waiting, and raises DTR only once the port
-' is open, leaving it off where the port cannot take it.
+' Stand-in for two behaviours of System.IO.Ports.SerialPort under Mono on Linux: Mono never raises
+' DataReceived there, and its Open always sets DTR, which fails on a pseudo-terminal (no modem lines).
+' This class inherits the real port, raises DataReceived itself when bytes are waiting, and where the
+' port has no modem lines opens it without DTR.
 Public Class SerialPort
     Inherits System.IO.Ports.SerialPort
 
@@ -21,13 +21,29 @@ Public Class SerialPort
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Opens the port with DTR as set. Where setting it fails for want of modem lines, the port is
+    ''' opened again through Mono's own port stream without touching DTR or RTS.
+    ''' </summary>
     Public Shadows Sub Open()
-        Dim raiseDtr As Boolean = DtrEnable
-        DtrEnable = False
-        MyBase.Open()
         Try
-            DtrEnable = raiseDtr
+            MyBase.Open()
         Catch ex As System.IO.IOException
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Static
+            Dim streamType As Type = GetType(System.IO.Ports.SerialPort).Assembly.GetType("System.IO.Ports.SerialPortStream")
+            If streamType Is Nothing Then
+                Throw
+            End If
+            Dim fd As Integer = CInt(streamType.GetMethod("open_serial", flags).Invoke(Nothing, New Object() {PortName}))
+            If fd = -1 OrElse Not CBool(streamType.GetMethod("set_attributes", flags).Invoke(Nothing, New Object() {fd, BaudRate, Parity, DataBits, StopBits, Handshake})) Then
+                Throw
+            End If
+            Dim portStream As Object = Runtime.Serialization.FormatterServices.GetUninitializedObject(streamType)
+            streamType.GetField("fd", flags).SetValue(portStream, fd)
+            streamType.GetField("read_timeout", flags).SetValue(portStream, ReadTimeout)
+            streamType.GetField("write_timeout", flags).SetValue(portStream, WriteTimeout)
+            GetType(System.IO.Ports.SerialPort).GetField("stream", flags).SetValue(Me, portStream)
+            GetType(System.IO.Ports.SerialPort).GetField("is_open", flags).SetValue(Me, True)
         End Try
     End Sub
 End Class

@@ -6,7 +6,8 @@
 '
 ' State folder (plain text; lines starting with # are comments):
 '   info.txt      key=value: serial, version, bp, logging (on|off), logfile, loginterval (s),
-'                 clockoffset (s added to this machine's clock), scrollinterval (s), circ (1|0),
+'                 clockoffset (s added to this machine's clock), scrollinterval (s),
+'                 scrolling (on|off, kept across a restart as the probe keeps it), circ (1|0),
 '                 wipes, autooff
 '   params.txt    NAME,UNITS,SENSOR,C|-,SCALE,STANDARDS   what the probe can measure; C = can be
 '                 calibrated, SCALE = graph half-range, STANDARDS = space-separated calibration choices
@@ -43,7 +44,7 @@ Module ProbeStandIn
         stateDir = Path.GetFullPath(args(1))
         filesDir = Path.Combine(stateDir, "files")
         Directory.CreateDirectory(filesDir)
-        For Each kv As String In "serial=00000000 version=2.31 bp=760.0 logging=off logfile=LOG01 loginterval=60 clockoffset=0 scrollinterval=5 circ=0 wipes=1 autooff=0".Split(" "c)
+        For Each kv As String In "serial=00000000 version=2.31 bp=760.0 logging=off logfile=LOG01 loginterval=60 clockoffset=0 scrollinterval=5 scrolling=off circ=0 wipes=1 autooff=0".Split(" "c)
             InfoKeys.Add(kv.Split("="c)(0))
             Info(kv.Split("="c)(0)) = kv.Split("="c)(1)
         Next
@@ -51,6 +52,7 @@ Module ProbeStandIn
             If row.IndexOf("=") > 0 Then SetInfo(row.Substring(0, row.IndexOf("=")).Trim(), row.Substring(row.IndexOf("=") + 1).Trim(), False)
         Next
         nextLog = DateTime.Now.AddSeconds(Num(Info("loginterval")))
+        scrolling = Info("scrolling") = "on"
         Dim input As New FileStream(args(0), FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 1)
         port = New FileStream(args(0), FileMode.Open, FileAccess.Write, FileShare.ReadWrite, 1)
         Dim ticker As New Thread(AddressOf Tick)
@@ -188,7 +190,10 @@ Module ProbeStandIn
             If t + 1 >= flags.Length OrElse Num(flags(t + 1)) < 1 Then Reply("?") : Return
             SetInfo("scrollinterval", CInt(Num(flags(t + 1))).ToString())
         End If
-        If isOn Or isOff Then scrolling = isOn
+        If isOn Or isOff Then
+            scrolling = isOn
+            SetInfo("scrolling", If(isOn, "on", "off"))
+        End If
         nextScroll = DateTime.Now.AddSeconds(1)
         Reply()
     End Sub
@@ -309,22 +314,31 @@ Module ProbeStandIn
     Sub Tick()
         Do
             Thread.Sleep(200)
-            SyncLock Gate
-                Dim now As DateTime = DateTime.Now
-                If calParam IsNot Nothing AndAlso now >= nextCal Then
-                    Send("#DATA: " & Stamp() & "," & Info("circ") & "," & Reading(calParam, Nothing) & vbCrLf)
-                    nextCal = now.AddSeconds(1)
-                ElseIf calParam Is Nothing AndAlso scrolling AndAlso now >= nextScroll Then
-                    Send("#DATA: " & Stamp() & "," & Info("circ") & "," & Values() & vbCrLf)
-                    nextScroll = nextScroll.AddSeconds(Num(Info("scrollinterval")))
-                    If nextScroll < now Then nextScroll = now.AddSeconds(Num(Info("scrollinterval")))
-                End If
-                If Info("logging") = "on" AndAlso now >= nextLog Then
-                    AppendRow(Info("logfile"), DataHeader(), Stamp() & "," & Values())
-                    nextLog = now.AddSeconds(Num(Info("loginterval")))
-                End If
-            End SyncLock
+            Try
+                TickOnce()
+            Catch ex As IOException
+                Console.WriteLine("port closed: " & ex.Message)
+                Environment.Exit(0)
+            End Try
         Loop
+    End Sub
+
+    Sub TickOnce()
+        SyncLock Gate
+            Dim now As DateTime = DateTime.Now
+            If calParam IsNot Nothing AndAlso now >= nextCal Then
+                Send("#DATA: " & Stamp() & "," & Info("circ") & "," & Reading(calParam, Nothing) & vbCrLf)
+                nextCal = now.AddSeconds(1)
+            ElseIf calParam Is Nothing AndAlso scrolling AndAlso now >= nextScroll Then
+                Send("#DATA: " & Stamp() & "," & Info("circ") & "," & Values() & vbCrLf)
+                nextScroll = nextScroll.AddSeconds(Num(Info("scrollinterval")))
+                If nextScroll < now Then nextScroll = now.AddSeconds(Num(Info("scrollinterval")))
+            End If
+            If Info("logging") = "on" AndAlso now >= nextLog Then
+                AppendRow(Info("logfile"), DataHeader(), Stamp() & "," & Values())
+                nextLog = now.AddSeconds(Num(Info("loginterval")))
+            End If
+        End SyncLock
     End Sub
 
     Function DataHeader() As String
@@ -407,9 +421,9 @@ Module ProbeStandIn
         Return Double.NaN
     End Function
 
-    ''' <summary>A reply: each line ends CR LF, then the prompt with no line end.</summary>
+    ''' <summary>A reply: each line ends CR LF (no lines: a bare CR LF), then the prompt with no line end.</summary>
     Sub Reply(ByVal ParamArray replyLines() As String)
-        Send(String.Concat(replyLines.Select(Function(l) l & vbCrLf)) & ">")
+        Send(If(replyLines.Length = 0, vbCrLf, String.Concat(replyLines.Select(Function(l) l & vbCrLf))) & ">")
     End Sub
 
     Sub Send(ByVal text As String)
