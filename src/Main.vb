@@ -876,7 +876,7 @@ Public Class Main
                         Catch e As Exception
                             HandleError("circ", e, TRACEONLY)
                         End Try
-                    Case temp.IndexOf("date") = 0
+                    Case temp.IndexOf("date") = 0, temp.StartsWith("setwipe")
                         Try
                             If commandsToExecute.IndexOf("|") <> -1 Then
                                 commandsToExecute = commandsToExecute.Substring(commandsToExecute.IndexOf("|") + 1)
@@ -2959,7 +2959,7 @@ Public Class Main
                                                         ' After the wrap, earlier readings are read from the
                                                         ' top of the ring.
                                                         If (Graphs.currentStart - newI) < 0 Then 'once the current pointer wraps around the array.. we are picking it up from the latest set
-                                                            doubleNum += Graphs.GraphArray(i).dataSet(Graphs.GraphArray(0).NUMOFPOINTS - newI)  'graph Array NUMOFPOINTS is the max array size
+                                                            doubleNum += Graphs.GraphArray(i).dataSet(Graphs.GraphArray(0).NUMOFPOINTS + 1 + Graphs.currentStart - newI)  'the ring holds NUMOFPOINTS + 1 slots
                                                         Else
                                                             doubleNum += Graphs.GraphArray(i).dataSet(Graphs.currentStart - newI)
                                                         End If

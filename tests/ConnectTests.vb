@@ -7,19 +7,206 @@ Public Class ConnectTests
         Me.session = session
     End Sub
 
+    Private Function Scrolled() As String()
+        Return File.ReadAllLines(Path.Combine(session.StateFolder, "scrolled.txt"))
+    End Function
+
     <Fact>
     Public Sub Connect_ShowsARowPerScrolledParameterWithTheProbesReadings()
-        Dim scrolled() As String = File.ReadAllLines(Path.Combine(session.StateFolder, "scrolled.txt"))
-        session.WaitUntil(Function() session.Main.ListView1.Items.Count = scrolled.Length + 1, 30)
+        Dim names() As String = Scrolled()
+        Dim readings() As String = File.ReadAllLines(Path.Combine(session.StateFolder, "readings.txt"))
+        session.WaitUntil(Function() session.Main.ListView1.Items.Count = names.Length + 1, 30)
         session.OnUi(Sub()
                          Assert.Equal("Parameter", session.Main.ListView1.Items(0).Text)
-                         For i As Integer = 0 To scrolled.Length - 1
+                         For i As Integer = 0 To names.Length - 1
                              Dim row As ListViewItem = session.Main.ListView1.Items(i + 1)
-                             Assert.Equal(scrolled(i).Replace("_", " ") & ":", row.Text)
-                             Assert.True(IsNumeric(row.SubItems(1).Text))
+                             Dim stored As Double = Val(Array.Find(readings, Function(r) r.StartsWith(names(i) & ",")).Split(","c)(1))
+                             Assert.Equal(names(i).Replace("_", " ") & ":", row.Text)
+                             Assert.InRange(Val(row.SubItems(1).Text), stored * 0.8, stored * 1.2)
                              Assert.True(IsNumeric(row.SubItems(2).Text))
                          Next
                      End Sub)
         Assert.StartsWith("SS: ", session.OnUi(Function() session.Main.ToolStripStatusLabel1.Text))
+    End Sub
+
+    <Fact>
+    Public Sub Average_IsTheMeanOfTheNewestElevenReadingsAcrossTheRingsWrap()
+        ' Once the ring has wrapped, the older readings come from its top.
+        session.WaitUntil(Function() CalriRen.My.MyProject.Forms.Graphs.graphArrayFull And CalriRen.My.MyProject.Forms.Graphs.currentStart > 0 And CalriRen.My.MyProject.Forms.Graphs.currentStart < 6, 200)
+        session.OnUi(Sub()
+                         Dim graphs As CalriRen.Graphs = CalriRen.My.MyProject.Forms.Graphs
+                         Dim sum As Decimal = 0
+                         For n As Integer = 1 To 11
+                             Dim slot As Integer = graphs.currentStart - n
+                             If slot < 0 Then slot += graphs.GraphArray(0).NUMOFPOINTS + 1
+                             sum += graphs.GraphArray(0).dataSet(slot)
+                         Next
+                         Dim shown As String = session.Main.ListView1.Items(1).SubItems(2).Text
+                         Assert.StartsWith(shown, (sum / 11).ToString())
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NoProbe_WithoutComSettingsTriesCom1AndShowsTheGuidance()
+        Dim settings As String = File.ReadAllText("/My Documents/comsettings.txt")
+        File.Delete("/My Documents/comsettings.txt")
+        Dim second As CalriRen.Main = Nothing
+        Try
+            session.OnUi(Sub()
+                             second = New CalriRen.Main
+                             second.Show()
+                         End Sub)
+            session.WaitUntil(Function() CalriRen.My.MyProject.Forms.Notify.Visible, 15)
+            session.OnUi(Sub()
+                             Assert.StartsWith("Cannot open COM1.", CalriRen.My.MyProject.Forms.Notify.Label1.Text)
+                             Assert.Contains("COM1", second.ToolStripStatusLabel1.Text)
+                             Assert.False(second.mantaPort.IsOpen)
+                         End Sub)
+        Finally
+            session.OnUi(Sub()
+                             For Each timerName As String In New String() {"initTimeoutTimer", "keepAliveTimer", "comTimeoutTimer", "mainTimer"}
+                                 CType(GetType(CalriRen.Main).GetField("_" & timerName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(second), Timer).Enabled = False
+                             Next
+                             second.Close()
+                             CalriRen.My.MyProject.Forms.Notify.Button1.PerformClick()
+                         End Sub)
+            File.WriteAllText("/My Documents/comsettings.txt", settings)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NoProbe_ReadingsTurnToStarsAndComeBackWhenTheProbeRestarts()
+        session.StopProbe()
+        Try
+            session.WaitUntil(Function() session.Main.ListView1.Items(1).SubItems(1).Text = "***", 40)
+        Finally
+            session.StartProbe()
+        End Try
+        session.WaitUntil(Function() IsNumeric(session.Main.ListView1.Items(1).SubItems(1).Text), 40)
+        session.WaitUntil(Function() session.Main.ToolStripStatusLabel1.Text.StartsWith("SS: ") And session.Main.commandsToExecute = "", 60)
+    End Sub
+
+    <Fact>
+    Public Sub Graphing_ShowsAGraphPerScrolledParameter()
+        Dim names() As String = Scrolled()
+        session.OnUi(Sub() session.Main.GraphingToolStripMenuItem.PerformClick())
+        session.OnUi(Sub()
+                         Dim graphs As CalriRen.Graphs = CalriRen.My.MyProject.Forms.Graphs
+                         Assert.True(graphs.Visible)
+                         For i As Integer = 0 To names.Length - 1
+                             Assert.Equal(names(i).Replace("_", " "), graphs.GraphArray(i).sensorTitle)
+                         Next
+                         Assert.True(graphs.GraphArray(0).Visible And graphs.GraphArray(1).Visible)
+                         graphs.Button2.PerformClick()
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CircLogAndWipe_SendTheirCommandsAndTheMenuFollows()
+        Dim wipes As Integer = CInt(session.ProbeInfo("wipecycles"))
+        session.OnUi(Sub() session.Main.TurnCirculatorOn.PerformClick())
+        ProbeSession.WaitFor(Function() session.ProbeInfo("circ") = "1", 10)
+        Threading.Thread.Sleep(2500)
+        Assert.Equal("Circ ON", session.OnUi(Function() session.Main.TurnCirculatorOn.Text))
+        session.OnUi(Sub() session.Main.TurnCirculatorOn.PerformClick())
+        ProbeSession.WaitFor(Function() session.ProbeInfo("circ") = "0", 10)
+        session.WaitUntil(Function() session.Main.TurnCirculatorOn.Text = "Circ OFF", 10)
+
+        session.OnUi(Sub() session.Main.Logging.PerformClick())
+        ProbeSession.WaitFor(Function() session.ProbeInfo("logging") = "on", 15)
+        session.WaitUntil(Function() session.Main.Logging.Text = "Log ON" And session.Main.commandsToExecute = "", 15)
+        session.OnUi(Sub() session.Main.Logging.PerformClick())
+        ProbeSession.WaitFor(Function() session.ProbeInfo("logging") = "off", 15)
+        session.WaitUntil(Function() session.Main.Logging.Text = "Log OFF" And session.Main.commandsToExecute = "", 15)
+
+        session.OnUi(Sub() session.Main.WipeOneCycle.PerformClick())
+        ProbeSession.WaitFor(Function() CInt(session.ProbeInfo("wipecycles")) = wipes + 1, 10)
+    End Sub
+
+    <Fact>
+    Public Sub ScrollInterval_ChangesHowOftenDataComesAndIsSaved()
+        For Each choice As String In New String() {"2", "1"}
+            session.Post(Sub() session.Main.ScrollIntervalToolStripMenuItem.PerformClick())
+            Dim dialog As CalriRen.ScrollSetup = session.WaitForForm(Of CalriRen.ScrollSetup)(10)
+            session.OnUi(Sub()
+                             For Each c As Control In dialog.GroupBox1.Controls
+                                 If c.Text = choice Then CType(c, RadioButton).Checked = True
+                             Next
+                             dialog.OK.PerformClick()
+                         End Sub)
+            ProbeSession.WaitFor(Function() session.ProbeInfo("scrollinterval") = choice, 15)
+            session.WaitUntil(Function() session.Main.commandsToExecute = "", 15)
+            Assert.Equal(choice, session.OnUi(Function() session.Main.savedSettings.ScrollInterval.ToString()))
+        Next
+        session.OnUi(Sub() session.Main.savedSettings.SaveSettings())
+        Assert.Contains("ScrollInterval=1", File.ReadAllText("/My Documents/settings.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub SensorsAndParams_OkWithAnotherSetRewritesTheProbesListAndTheTable()
+        Dim before() As String = Scrolled()
+        Dim dropped As String = before(before.Length - 1).Replace("_", " ")
+        ChangeCheckedParameter(dropped, False)
+        ProbeSession.WaitFor(Function() Scrolled().Length = before.Length - 1, 20)
+        session.WaitUntil(Function() session.Main.ListView1.Items.Count = before.Length, 20)
+        ChangeCheckedParameter(dropped, True)
+        ProbeSession.WaitFor(Function() Scrolled().Length = before.Length, 20)
+        session.WaitUntil(Function() session.Main.ListView1.Items.Count = before.Length + 1, 20)
+        Assert.Equal(before.OrderBy(Function(n) n), Scrolled().OrderBy(Function(n) n))
+    End Sub
+
+    Private Sub ChangeCheckedParameter(ByVal name As String, ByVal checked As Boolean)
+        session.Post(Sub() session.Main.SensorInfoToolStripMenuItem.PerformClick())
+        Dim dialog As CalriRen.SensorInfo = session.WaitForForm(Of CalriRen.SensorInfo)(10)
+        session.OnUi(Sub()
+                         Dim row As ListViewItem = dialog.ListView1.Items.Cast(Of ListViewItem)().First(Function(r) r.Text = name)
+                         row.Checked = checked
+                         dialog.OKbutton.PerformClick()
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SetBP_ConvertsBothWaysReadsTheProbeAndSendsTheValue()
+        session.Post(Sub() session.Main.SetBPToolStripMenuItem.PerformClick())
+        Dim dialog As CalriRen.SetBP = session.WaitForForm(Of CalriRen.SetBP)(10)
+        session.OnUi(Sub()
+                         dialog.ELTextBox.Text = "1000"
+                         Assert.InRange(CDbl(dialog.BPTextBox.Text), 732.9, 733.0)
+                         dialog.BPTextBox.Text = "760"
+                         Assert.InRange(CDbl(dialog.ELTextBox.Text), -0.5, 0.5)
+                         Assert.True(dialog.CheckBP.Enabled)
+                     End Sub)
+        Threading.Thread.Sleep(2000)
+        session.OnUi(Sub() dialog.Button4.PerformClick())
+        session.WaitUntil(Function() dialog.BPTextBox.Text = session.ProbeInfo("bp"), 10)
+        session.OnUi(Sub() dialog.CheckBP.PerformClick())
+        session.WaitUntil(Function() dialog.BPTextBox.Text <> session.ProbeInfo("bp"), 10)
+        session.OnUi(Sub()
+                         dialog.BPTextBox.Text = "745.5"
+                         dialog.Button1.PerformClick()
+                     End Sub)
+        ProbeSession.WaitFor(Function() session.ProbeInfo("bp") = "745.5", 15)
+        session.WaitUntil(Function() session.Main.commandsToExecute = "", 15)
+    End Sub
+
+    <Fact>
+    Public Sub AboutAndExit_ShowTheVersionThenSaveTheSettingsAndCloseThePort()
+        session.Post(Sub() session.Main.AboutButton.PerformClick())
+        Assert.StartsWith("Amphibian Version: 0.1.10.5", session.AnswerMessageBox("OK", 10))
+
+        session.Post(Sub() session.Main.DOWarmupTimeToolStripMenuItem.PerformClick())
+        Dim dialog As CalriRen.TimeSet = session.WaitForForm(Of CalriRen.TimeSet)(10)
+        session.OnUi(Sub()
+                         dialog.DateTimePicker1.Value = DateTime.Today.AddHours(1).AddMinutes(23).AddSeconds(45)
+                         dialog.Button1.PerformClick()
+                     End Sub)
+        Dim port As CalriRen.SerialPort = session.Main.mantaPort
+        session.Post(Sub() session.Main.MenuItem9.PerformClick())
+        session.WaitForExit()
+        Assert.False(port.IsOpen)
+        Assert.Contains("DOWarmupTime=" & DateTime.Today.ToString("yyyy-MM-dd") & "T01:23:45", File.ReadAllText("/My Documents/settings.txt"))
+
+        session.StartProgram()
+        Assert.Equal(New TimeSpan(1, 23, 45), session.OnUi(Function() session.Main.savedSettings.DOWarmupTime.TimeOfDay))
     End Sub
 End Class

@@ -28,6 +28,11 @@ Public Class ProbeSession
         socat = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & RunFolder & "/COM1 pty,raw,echo=0,link=" & RunFolder & "/PROBE1") With {.UseShellExecute = False})
         WaitFor(Function() File.Exists(RunFolder & "/PROBE1") And File.Exists(RunFolder & "/COM1"), 10)
         StartProbe()
+        StartProgram()
+    End Sub
+
+    ''' <summary>Starts the program's default Main form on a new UI thread and waits until it is connected.</summary>
+    Public Sub StartProgram()
         Dim ready As New ManualResetEvent(False)
         uiThread = New Thread(Sub()
                                   Main = CalriRen.My.MyProject.Forms.Main
@@ -41,6 +46,14 @@ Public Class ProbeSession
         WaitUntil(Function() Main.ToolStripStatusLabel1.Text.StartsWith("SS: "), 90)
     End Sub
 
+    ''' <summary>A value of the stand-in's info.txt.</summary>
+    Public Function ProbeInfo(ByVal key As String) As String
+        For Each line As String In File.ReadAllLines(Path.Combine(StateFolder, "info.txt"))
+            If line.StartsWith(key & "=") Then Return line.Substring(key.Length + 1)
+        Next
+        Return Nothing
+    End Function
+
     Public Sub StartProbe()
         probe = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Probe.exe") & """ " & RunFolder & "/PROBE1 " & StateFolder) With {.UseShellExecute = False})
     End Sub
@@ -48,6 +61,11 @@ Public Class ProbeSession
     Public Sub StopProbe()
         probe.Kill()
         probe.WaitForExit()
+    End Sub
+
+    ''' <summary>Waits for the UI thread to end after the program's own Exit.</summary>
+    Public Sub WaitForExit()
+        uiThread.Join(30000)
     End Sub
 
     ''' <summary>Runs work on the UI thread and returns its result.</summary>

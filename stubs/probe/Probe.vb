@@ -8,7 +8,7 @@
 '   info.txt      key=value: serial, version, bp, logging (on|off), logfile, loginterval (s),
 '                 clockoffset (s added to this machine's clock), scrollinterval (s),
 '                 scrolling (on|off, kept across a restart as the probe keeps it), circ (1|0),
-'                 wipes, autooff
+'                 wipes, wipecycles (wipe cycles run), autooff
 '   params.txt    NAME,UNITS,SENSOR,C|-,SCALE,STANDARDS   what the probe can measure; C = can be
 '                 calibrated, SCALE = graph half-range, STANDARDS = space-separated calibration choices
 '   sensors.txt   MODEL,SERIAL,TYPE,STATUS,SRF,PORT,FWVER
@@ -44,7 +44,7 @@ Module ProbeStandIn
         stateDir = Path.GetFullPath(args(1))
         filesDir = Path.Combine(stateDir, "files")
         Directory.CreateDirectory(filesDir)
-        For Each kv As String In "serial=00000000 version=2.31 bp=760.0 logging=off logfile=LOG01 loginterval=60 clockoffset=0 scrollinterval=5 scrolling=off circ=0 wipes=1 autooff=0".Split(" "c)
+        For Each kv As String In "serial=00000000 version=2.31 bp=760.0 logging=off logfile=LOG01 loginterval=60 clockoffset=0 scrollinterval=5 scrolling=off circ=0 wipes=1 wipecycles=0 autooff=0".Split(" "c)
             InfoKeys.Add(kv.Split("="c)(0))
             Info(kv.Split("="c)(0)) = kv.Split("="c)(1)
         Next
@@ -171,7 +171,7 @@ Module ProbeStandIn
                     If text <> "" AndAlso Not text.EndsWith(vbCrLf) Then text &= vbCrLf
                     Send("File " & Path.GetFileName(f) & vbCrLf & text)
                 End If
-            Case "wipe" : Reply()
+            Case "wipe" : SetInfo("wipecycles", (CInt(Num(Info("wipecycles"))) + 1).ToString()) : Reply()
             Case "setwipe"
                 If words.Length = 2 AndAlso Num(words(1)) >= 1 AndAlso Num(words(1)) <= 6 Then SetInfo("wipes", CInt(Num(words(1))).ToString()) : Reply() Else Reply("ERR: wipes per cycle 1 to 6")
             Case "auto-off"
