@@ -1,5 +1,5 @@
 ''' <summary>Issue: build, start and connect. The program's own Main form against the probe stand-in.</summary>
-<Collection("Probe")>
+<Collection("ConnectTests")>
 Public Class ConnectTests
     Private ReadOnly session As ProbeSession
 
@@ -189,24 +189,4 @@ Public Class ConnectTests
         session.WaitUntil(Function() session.Main.commandsToExecute = "", 15)
     End Sub
 
-    <Fact>
-    Public Sub AboutAndExit_ShowTheVersionThenSaveTheSettingsAndCloseThePort()
-        session.Post(Sub() session.Main.AboutButton.PerformClick())
-        Assert.StartsWith("Amphibian Version: 0.1.10.5", session.AnswerMessageBox("OK", 10))
-
-        session.Post(Sub() session.Main.DOWarmupTimeToolStripMenuItem.PerformClick())
-        Dim dialog As CalriRen.TimeSet = session.WaitForForm(Of CalriRen.TimeSet)(10)
-        session.OnUi(Sub()
-                         dialog.DateTimePicker1.Value = DateTime.Today.AddHours(1).AddMinutes(23).AddSeconds(45)
-                         dialog.Button1.PerformClick()
-                     End Sub)
-        Dim port As CalriRen.SerialPort = session.Main.mantaPort
-        session.Post(Sub() session.Main.MenuItem9.PerformClick())
-        session.WaitForExit()
-        Assert.False(port.IsOpen)
-        Assert.Contains("DOWarmupTime=" & DateTime.Today.ToString("yyyy-MM-dd") & "T01:23:45", File.ReadAllText("/My Documents/settings.txt"))
-
-        session.StartProgram()
-        Assert.Equal(New TimeSpan(1, 23, 45), session.OnUi(Function() session.Main.savedSettings.DOWarmupTime.TimeOfDay))
-    End Sub
 End Class

@@ -1,5 +1,7 @@
 Imports System.Threading
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' One session for all tests: a socat pty pair, the probe stand-in on one end and the program's
 ''' default Main form on the other, run on a UI thread of its own. Forms are reached on that thread
@@ -68,13 +70,20 @@ Public Class ProbeSession
         uiThread.Join(30000)
     End Sub
 
-    ''' <summary>Runs work on the UI thread and returns its result.</summary>
+    ''' <summary>Runs work on the UI thread and returns its result; fails when the UI thread is held up.</summary>
     Public Function OnUi(Of T)(ByVal work As Func(Of T)) As T
-        Return CType(Main.Invoke(work), T)
+        Dim result As IAsyncResult = Main.BeginInvoke(work)
+        If Not result.AsyncWaitHandle.WaitOne(30000) Then
+            Throw New TimeoutException("The UI thread is held up")
+        End If
+        Return CType(Main.EndInvoke(result), T)
     End Function
 
     Public Sub OnUi(ByVal work As Action)
-        Main.Invoke(work)
+        OnUi(Function()
+                 work()
+                 Return True
+             End Function)
     End Sub
 
     ''' <summary>Starts work on the UI thread without waiting, for clicks that open a modal dialog.</summary>
@@ -144,7 +153,7 @@ Public Class ProbeSession
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
-            OnUi(Sub() Main.Close())
+            Main.BeginInvoke(New Action(Sub() Main.Close()))
         Catch ex As Exception
         End Try
         For Each p As Process In New Process() {probe, socat}
@@ -156,7 +165,30 @@ Public Class ProbeSession
     End Sub
 End Class
 
-<CollectionDefinition("Probe")>
-Public Class ProbeCollection
+' Each test class gets a session of its own, one after another, so a dialog left open in one
+' class holds up no other.
+<CollectionDefinition("ConnectTests")>
+Public Class ConnectTestsSession
+    Implements ICollectionFixture(Of ProbeSession)
+End Class
+
+<CollectionDefinition("DialogTests")>
+Public Class DialogTestsSession
+    Implements ICollectionFixture(Of ProbeSession)
+End Class
+
+
+<CollectionDefinition("SnapshotTests")>
+Public Class SnapshotTestsSession
+    Implements ICollectionFixture(Of ProbeSession)
+End Class
+
+<CollectionDefinition("FileTests")>
+Public Class FileTestsSession
+    Implements ICollectionFixture(Of ProbeSession)
+End Class
+
+<CollectionDefinition("GpsTests")>
+Public Class GpsTestsSession
     Implements ICollectionFixture(Of ProbeSession)
 End Class
