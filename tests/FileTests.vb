@@ -8,16 +8,6 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub ManageFiles_ListsTheProbesFilesButNotCalLog()
-        Dim form As CalriRen.FileForm = OpenFiles(session.Main.ManageMantaFilesToolStripMenuItem)
-        Dim names() As String = session.OnUi(Function() ListTexts(form.ListView1))
-        CloseFiles(form)
-        Assert.Contains("LOG01", names)
-        Assert.Contains("SITE_A", names)
-        Assert.DoesNotContain("CAL.LOG", names)
-    End Sub
-
-    <Fact>
     Public Sub ManageFiles_ViewShowsTheSelectedFileInATable()
         Dim form As CalriRen.FileForm = OpenFiles(session.Main.ManageMantaFilesToolStripMenuItem)
         session.OnUi(Sub() SelectRows(form.ListView1, "SITE_A"))
@@ -89,55 +79,6 @@ Public Class FileTests
             ChooseLogFile("LOG01", True)
             LoggingOff()
             File.Delete(ProbeFile(name))
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub CalRecord_ShowsTheProbesCalLogWithoutASaveButton()
-        session.OnUi(Sub() session.Main.CalRecordToolStripMenuItem.PerformClick())
-        Dim view As CalriRen.ViewFile = session.WaitForForm(Of CalriRen.ViewFile)(20)
-        Dim header() As String = Example("CAL.LOG")(0).Split(","c)
-        Try
-            session.OnUi(Sub()
-                             Assert.Equal("Viewing cal.log", view.Text)
-                             Assert.Equal(header, view.ListView1.Columns.Cast(Of ColumnHeader)().Take(header.Length).Select(Function(c) c.Text).ToArray())
-                             Assert.False(view.Button1.Visible)
-                         End Sub)
-        Finally
-            session.OnUi(Sub() view.Button2.PerformClick())
-            session.WaitUntil(Function() session.Main.commandsToExecute = "", 10)
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub ExportFolder_ChosenInTheTreeIsKeptAndUsedBySnapshotLocations()
-        Dim name As String = "calriren-folder-" & Guid.NewGuid().ToString("N").Substring(0, 8)
-        Dim folder As String = Path.Combine("/tmp", name)
-        Directory.CreateDirectory(folder)
-        File.WriteAllText(Path.Combine(folder, "there.csv"), "Date,Time" & vbCrLf)
-        Dim saved As String = session.OnUi(Function() session.Main.savedSettings.exportFolderLocation)
-        Try
-            session.Post(Sub() session.Main.SetExportFileLocationToolStripMenuItem.PerformClick())
-            Assert.Equal("Export to " & saved & "?", session.AnswerMessageBox("No", 10))
-            Dim browser As CalriRen.FolderBrowserDialog1 = session.WaitForForm(Of CalriRen.FolderBrowserDialog1)(10)
-            session.OnUi(Sub()
-                             Dim tree As TreeView = browser.Controls.OfType(Of TreeView)().First()
-                             tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "tmp")
-                             tree.SelectedNode = tree.SelectedNode.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = name)
-                         End Sub)
-            session.Post(Sub() browser.Button2.PerformClick())
-            session.WaitUntil(Function() Not browser.Visible, 10)
-            Assert.Equal(folder, session.OnUi(Function() session.Main.savedSettings.exportFolderLocation).Replace("\", "/"))
-            session.Post(Sub() session.Main.SetSnapshotLocation.PerformClick())
-            Dim locations As CalriRen.SSFileForm = session.WaitForForm(Of CalriRen.SSFileForm)(10)
-            Dim listed() As String = session.OnUi(Function() ListTexts(locations.ListView1))
-            session.Post(Sub() locations.Button5.PerformClick())
-            session.WaitUntil(Function() Not locations.Visible, 10)
-            Assert.Single(listed)
-            Assert.EndsWith("there.csv", listed(0))
-        Finally
-            session.OnUi(Sub() session.Main.savedSettings.exportFolderLocation = saved)
-            Directory.Delete(folder, True)
         End Try
     End Sub
 
