@@ -54,56 +54,6 @@ Public Class DialogTests
         Return Application.OpenForms.Cast(Of Form)().Any(Function(f) TypeOf f Is T AndAlso f.Visible)
     End Function
 
-    Private Sub SetUpLogging(ByVal name As String, ByVal interval As String)
-        Dim f As CalriRen.LoggingSetup = Open(Of CalriRen.LoggingSetup)(session.Main.LoggingIntervalToolStripMenuItem)
-        session.OnUi(Sub()
-                         f.LogFileTextBox.Text = name
-                         f.IntervalTextBox.Text = interval
-                         f.Button1.PerformClick()
-                     End Sub)
-        ProbeSession.WaitFor(Function() Info("logfile") = name AndAlso Info("loginterval") = interval, 15)
-        WaitIdle()
-    End Sub
-
-    ''' <summary>Creates a custom parameter through its dialog and returns the message shown.</summary>
-    Private Function AddCustomParam(ByVal name As String, ByVal equation As String) As String
-        Dim f As CalriRen.CustomParameter = Open(Of CalriRen.CustomParameter)(session.Main.MenuItem6)
-        session.OnUi(Sub()
-                         f.NameTextBox.Text = name
-                         f.EquationTextBox.Text = equation
-                         f.Button1.PerformClick()
-                     End Sub)
-        Dim message As String = session.AnswerMessageBox("OK", 15)
-        WaitIdle()
-        Return message
-    End Function
-
-    ''' <summary>Deletes a custom parameter through its dialog and returns the message shown.</summary>
-    Private Function DelCustomParam(ByVal name As String) As String
-        Dim f As CalriRen.DelCustomParameter = Open(Of CalriRen.DelCustomParameter)(session.Main.MenuItem7)
-        session.OnUi(Sub()
-                         f.NameTextBox.Text = name
-                         f.Button1.PerformClick()
-                     End Sub)
-        Dim message As String = session.AnswerMessageBox("OK", 15)
-        WaitIdle()
-        Return message
-    End Function
-
-    ''' <summary>Sets the time in the TimeSet dialog the menu item opens and answers OK.</summary>
-    Private Sub ChooseTime(ByVal item As MenuItem, ByVal value As DateTime)
-        Dim f As CalriRen.TimeSet = Open(Of CalriRen.TimeSet)(item)
-        session.OnUi(Sub()
-                         f.DateTimePicker1.Value = value
-                         f.Button1.PerformClick()
-                     End Sub)
-        Try
-            session.WaitUntil(Function() Not f.Visible, 10)
-        Catch ex As TimeoutException
-            Throw New TimeoutException("DEBUG " & session.OnUi(Function() String.Join(" | ", Application.OpenForms.Cast(Of Form)().Select(Function(x) x.GetType().Name & ":" & x.Visible & ":" & x.Text & ":" & If(x.GetType().Name = "MessageBoxForm", CStr(x.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(x)), "")))) & " picker=" & session.OnUi(Function() f.DateTimePicker1.Text))
-        End Try
-    End Sub
-
     Private Function ClockOffset() As Double
         Dim v As Double
         Return If(Double.TryParse(Info("clockoffset"), NumberStyles.Float, CultureInfo.InvariantCulture, v), v, Double.NaN)

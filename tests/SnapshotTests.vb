@@ -2,29 +2,6 @@ Imports System.Threading
 
 ''' <summary>Answers Mono's own file dialog (SaveFileDialog), which the program shows modally.</summary>
 Friend Module FileDialogAnswer
-    ''' <summary>
-    ''' Waits for the open file dialog, types path into its file-name box and presses its Save
-    ''' button. The press is posted, as the dialog may open a message box of its own.
-    ''' </summary>
-    Friend Sub AnswerFileDialog(ByVal session As ProbeSession, ByVal path As String, ByVal seconds As Integer)
-        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-        Dim dialog As FileDialog = Nothing
-        session.WaitUntil(Function()
-                              For Each f As Form In Application.OpenForms
-                                  If f.GetType().Name = "DialogForm" AndAlso f.Visible Then
-                                      dialog = TryCast(f.GetType().GetField("owner", flags).GetValue(f), FileDialog)
-                                      If dialog IsNot Nothing Then Return True
-                                  End If
-                              Next
-                              Return False
-                          End Function, seconds)
-        Dim save As Button = session.OnUi(Function()
-                                              CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = path
-                                              Return CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button)
-                                          End Function)
-        session.Post(Sub() save.PerformClick())
-    End Sub
-
     ''' <summary>The first-column texts of a list (call on the UI thread).</summary>
     Friend Function ListTexts(ByVal list As ListView) As String()
         Return list.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
@@ -83,26 +60,6 @@ Public Class SnapshotTests
         End Try
     End Sub
 
-    Private Sub CreateNewOverExisting(ByVal existing As String, ByVal overwrite As Boolean)
-        Dim form As CalriRen.SSFileForm = OpenLocations()
-        session.Post(Sub() form.Button1.PerformClick())
-        AnswerFileDialog(session, existing, 10)
-        Assert.EndsWith("already exists. Do you want to overwrite it?", session.AnswerMessageBox("OK", 10))
-        Dim ask As CalriRen.AppendOverwrite = session.WaitForForm(Of CalriRen.AppendOverwrite)(10)
-        session.Post(Sub() If overwrite Then ask.Button1.PerformClick() Else ask.Button2.PerformClick())
-        If overwrite Then Assert.StartsWith("Delete file and start over", session.AnswerMessageBox("Yes", 10))
-        session.WaitUntil(Function() Not form.Visible, 10)
-    End Sub
-
-    Private Sub Annotate(ByVal text As String, ByVal ok As Boolean, ByVal linesAfter As Integer)
-        Dim snap As String = session.OnUi(Function() session.Main.savedSettings.SnapshotFileLocation)
-        session.Post(Sub() session.Main.TakeaSnapshotWithAnnotate.PerformClick())
-        Dim form As CalriRen.AnnotateForm = session.WaitForForm(Of CalriRen.AnnotateForm)(10)
-        session.OnUi(Sub() form.TextBox1.Text = text)
-        session.Post(Sub() If ok Then form.Button1.PerformClick() Else form.Button2.PerformClick())
-        ProbeSession.WaitFor(Function() File.Exists(snap) AndAlso File.ReadAllLines(snap).Length = linesAfter, 10)
-    End Sub
-
     Private Sub SetCapture(ByVal isOn As Boolean)
         session.Post(Sub() session.Main.MenuItem5.PerformClick())
         Dim form As CalriRen.CaptureForm = session.WaitForForm(Of CalriRen.CaptureForm)(10)
@@ -117,17 +74,6 @@ Public Class SnapshotTests
 
     Private Function ExpectedHeader() As String
         Return "Date,Time," & String.Join(",", Scrolled().Select(Function(s) s.Replace("_", " "))) & ",Annotation"
-    End Function
-
-    Private Function NewFile(ByVal name As String, ByVal text As String) As String
-        Dim p As String = Path.Combine(session.ExportFolder, Guid.NewGuid().ToString("N").Substring(0, 8) & "-" & name)
-        File.WriteAllText(p, text)
-        Return p
-    End Function
-
-    Private Function OpenLocations() As CalriRen.SSFileForm
-        session.Post(Sub() session.Main.SetSnapshotLocation.PerformClick())
-        Return session.WaitForForm(Of CalriRen.SSFileForm)(10)
     End Function
 
     Private Function SaveLocations() As String()
