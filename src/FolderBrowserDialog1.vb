@@ -77,7 +77,7 @@ Friend Class FolderBrowserDialog1
       Dim path As String
 
       If tn.FullPath = "" Then
-         path = "\"
+         path = System.IO.Path.DirectorySeparatorChar
       Else
          path = tn.FullPath
       End If

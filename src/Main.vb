@@ -1426,9 +1426,9 @@ Public Class Main
                 fileToWrite = stringOfFilesToGet
                 ViewFile1 = New ViewFile
 
+                ViewFile1.Text = "Viewing " + fileToWrite
                 ViewFile1.Visible = True
 
-                ViewFile1.Text = "Viewing " + fileToWrite
                 If (Not (fileToWrite = "cal.log")) Then
                     viewReceivedString = viewReceivedString.Substring(viewReceivedString.IndexOf(Chr(13)) + 1)
                     commandsToExecute = ""
@@ -1970,8 +1970,8 @@ Public Class Main
     End Sub
 
     ''' <summary>
-    ''' Returns True and updates thisTime only when the dialog returns OK and its text parses as a
-    ''' date and time. Otherwise thisTime is unchanged.
+    ''' Returns True and sets thisTime to today at the dialog's time only when the dialog returns OK.
+    ''' Otherwise thisTime is unchanged.
     ''' </summary>
     Private Function GetTimeFromDialog(ByRef thisTime As DateTime, ByVal titleString As String) As Boolean
         Dim dr As DialogResult
@@ -1981,7 +1981,7 @@ Public Class Main
             TimeSet.Text = titleString
             timeToDisplay = thisTime
             If (TimeSet.ShowDialog() = DialogResult.OK) Then
-                thisTime = DateTime.Parse(TimeSet.DateTimePicker1.Text)
+                thisTime = DateTime.Today.Add(TimeSet.DateTimePicker1.Value.TimeOfDay)
                 Return True
             End If
         Catch e As Exception

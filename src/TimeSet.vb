@@ -46,7 +46,7 @@ Public Class TimeSet
                 Refresh()
             End If
 
-            DateTimePicker1.Text = Main.timeToDisplay
+            DateTimePicker1.Value = Main.timeToDisplay
             ' A caller title containing "Log" drops seconds. These widths are set after the
             ' doubling, so they stay 75 or 90.
             If Text.IndexOf("Log") <> -1 Then

@@ -207,7 +207,7 @@ Public Class ViewFile
             Painted = True
             Me.Refresh()
         End If
-        If Me.Text.StartsWith("cal.log") Then
+        If Me.Text.EndsWith("cal.log") Then
             Button1.Visible = False
         Else
             Button1.Visible = True

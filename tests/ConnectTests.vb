@@ -190,3 +190,35 @@ Public Class ConnectTests
     End Sub
 
 End Class
+
+''' <summary>About and Exit, in a session of their own: Exit ends the program that the session started.</summary>
+<Collection("ExitTests")>
+Public Class ExitTests
+    Private ReadOnly session As ProbeSession
+
+    Public Sub New(ByVal session As ProbeSession)
+        Me.session = session
+    End Sub
+
+    <Fact>
+    Public Sub AboutAndExit_ShowTheVersionThenSaveTheSettingsAndCloseThePort()
+        session.Post(Sub() session.Main.AboutButton.PerformClick())
+        Assert.Matches("Version: [0-9.]+ on 240x320$", session.AnswerMessageBox("OK", 10))
+
+        session.Post(Sub() session.Main.DOWarmupTimeToolStripMenuItem.PerformClick())
+        Dim dialog As CalriRen.TimeSet = session.WaitForForm(Of CalriRen.TimeSet)(10)
+        session.OnUi(Sub()
+                         dialog.DateTimePicker1.Value = DateTime.Today.AddHours(1).AddMinutes(23).AddSeconds(45)
+                         dialog.Button1.PerformClick()
+                     End Sub)
+        Dim port As CalriRen.SerialPort = session.Main.mantaPort
+        session.Post(Sub() session.Main.MenuItem9.PerformClick())
+        session.WaitForExit()
+        Assert.False(port.IsOpen)
+        Assert.Contains("DOWarmupTime=" & DateTime.Today.ToString("yyyy-MM-dd") & "T01:23:45", File.ReadAllText("/My Documents/settings.txt"))
+
+        session.StartProgram()
+        Assert.Equal(New TimeSpan(1, 23, 45), session.OnUi(Function() session.Main.savedSettings.DOWarmupTime.TimeOfDay))
+    End Sub
+
+End Class

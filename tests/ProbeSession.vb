@@ -177,6 +177,10 @@ Public Class DialogTestsSession
     Implements ICollectionFixture(Of ProbeSession)
 End Class
 
+<CollectionDefinition("CalibrationTests")>
+Public Class CalibrationTestsSession
+    Implements ICollectionFixture(Of ProbeSession)
+End Class
 
 <CollectionDefinition("SnapshotTests")>
 Public Class SnapshotTestsSession
@@ -185,6 +189,11 @@ End Class
 
 <CollectionDefinition("FileTests")>
 Public Class FileTestsSession
+    Implements ICollectionFixture(Of ProbeSession)
+End Class
+
+<CollectionDefinition("ExitTests")>
+Public Class ExitTestsSession
     Implements ICollectionFixture(Of ProbeSession)
 End Class
 

@@ -2,6 +2,45 @@ Imports System.Threading
 
 ''' <summary>Answers Mono's own file dialog (SaveFileDialog), which the program shows modally.</summary>
 Friend Module FileDialogAnswer
+    ''' <summary>
+    ''' Waits for the open file dialog, types path into its file-name box and presses its Save
+    ''' button. The press is posted, as the dialog may open a message box of its own.
+    ''' </summary>
+    Friend Sub AnswerFileDialog(ByVal session As ProbeSession, ByVal path As String, ByVal seconds As Integer)
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim dialog As FileDialog = Nothing
+        session.WaitUntil(Function()
+                              For Each f As Form In Application.OpenForms
+                                  If f.GetType().Name = "DialogForm" AndAlso f.Visible Then
+                                      dialog = TryCast(f.GetType().GetField("owner", flags).GetValue(f), FileDialog)
+                                      If dialog IsNot Nothing Then Return True
+                                  End If
+                              Next
+                              Return False
+                          End Function, seconds)
+        Dim save As Button = session.OnUi(Function()
+                                              CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = path
+                                              Return CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button)
+                                          End Function)
+        session.Post(Sub() save.PerformClick())
+    End Sub
+
+    ''' <summary>The open ViewFile with that title; earlier ones may still be open.</summary>
+    Friend Function WaitForView(ByVal session As ProbeSession, ByVal title As String, ByVal seconds As Integer) As CalriRen.ViewFile
+        Dim found As CalriRen.ViewFile = Nothing
+        session.WaitUntil(Function()
+                              found = Application.OpenForms.OfType(Of CalriRen.ViewFile)().FirstOrDefault(Function(v) v.Visible AndAlso v.Text = title)
+                              Return found IsNot Nothing
+                          End Function, seconds)
+        Return found
+    End Function
+
+    ''' <summary>Closes a ViewFile with its Close button and waits until it is gone.</summary>
+    Friend Sub CloseView(ByVal session As ProbeSession, ByVal view As CalriRen.ViewFile)
+        session.OnUi(Sub() view.Button2.PerformClick())
+        session.WaitUntil(Function() view.IsDisposed OrElse Not view.Visible, 10)
+    End Sub
+
     ''' <summary>The first-column texts of a list (call on the UI thread).</summary>
     Friend Function ListTexts(ByVal list As ListView) As String()
         Return list.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
@@ -22,6 +61,105 @@ Public Class SnapshotTests
 
     Public Sub New(ByVal session As ProbeSession)
         Me.session = session
+    End Sub
+
+    <Fact>
+    Public Sub SnapshotLocations_ListsCsvFilesAndCreateNewSetsTheSnapshotFile()
+        Dim listed As String = NewFile("listed.csv", "Date,Time" & vbCrLf)
+        Dim created As String = Path.Combine(session.ExportFolder, Guid.NewGuid().ToString("N") & ".csv")
+        Dim saved() As String = SaveLocations()
+        Try
+            Dim form As CalriRen.SSFileForm = OpenLocations()
+            Assert.Contains(listed, session.OnUi(Function() ListTexts(form.ListView1)))
+            session.Post(Sub() form.Button1.PerformClick())
+            AnswerFileDialog(session, created, 10)
+            session.WaitUntil(Function() Not form.Visible, 10)
+            Assert.Equal(created, session.OnUi(Function() session.Main.savedSettings.SnapshotFileLocation))
+        Finally
+            RestoreLocations(saved)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SnapshotLocations_CreateNewOnAnExistingFile_OverwriteDeletesItAppendKeepsIt()
+        Dim kept As String = NewFile("kept.csv", "Date,Time" & vbCrLf)
+        Dim gone As String = NewFile("gone.csv", "Date,Time" & vbCrLf)
+        Dim saved() As String = SaveLocations()
+        Try
+            CreateNewOverExisting(kept, False)
+            Assert.True(File.Exists(kept))
+            Assert.Equal(kept, session.OnUi(Function() session.Main.savedSettings.SnapshotFileLocation))
+            CreateNewOverExisting(gone, True)
+            Assert.False(File.Exists(gone))
+            Assert.Equal(gone, session.OnUi(Function() session.Main.savedSettings.SnapshotFileLocation))
+        Finally
+            RestoreLocations(saved)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SnapshotLocations_SelectToUseMakesTheSelectedFileTheSnapshotFile()
+        Dim chosen As String = NewFile("chosen.csv", "Date,Time" & vbCrLf)
+        Dim saved() As String = SaveLocations()
+        Try
+            Dim form As CalriRen.SSFileForm = OpenLocations()
+            session.OnUi(Sub() SelectRows(form.ListView1, chosen))
+            session.Post(Sub() form.Button2.PerformClick())
+            session.WaitUntil(Function() Not form.Visible, 10)
+            Assert.Equal(chosen, session.OnUi(Function() session.Main.savedSettings.SnapshotFileLocation))
+        Finally
+            RestoreLocations(saved)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SnapshotLocations_ViewShowsTheSelectedFileInATable()
+        Dim shown As String = NewFile("shown.csv", "Date,Time,Temp" & vbCrLf & "06/03/2024,09:00:00,18.85" & vbCrLf)
+        Dim form As CalriRen.SSFileForm = OpenLocations()
+        session.OnUi(Sub() SelectRows(form.ListView1, shown))
+        session.Post(Sub() form.Button3.PerformClick())
+        Dim view As CalriRen.ViewFile = WaitForView(session, shown, 10)
+        session.OnUi(Sub()
+                         Assert.Equal("Temp", view.ListView1.Columns(2).Text)
+                         Assert.Equal(1, view.ListView1.Items.Count)
+                         Assert.Equal("18.85", view.ListView1.Items(0).SubItems(2).Text)
+                     End Sub)
+        CloseView(session, view)
+        session.Post(Sub() form.Button5.PerformClick())
+        session.WaitUntil(Function() Not form.Visible, 10)
+    End Sub
+
+    <Fact>
+    Public Sub SnapshotLocations_DeleteRemovesTheSelectedFileAfterConfirming()
+        Dim doomed As String = NewFile("doomed.csv", "Date,Time" & vbCrLf)
+        Dim form As CalriRen.SSFileForm = OpenLocations()
+        session.OnUi(Sub() SelectRows(form.ListView1, doomed))
+        session.Post(Sub() form.Button4.PerformClick())
+        Assert.Equal("Are you Sure?", session.AnswerMessageBox("OK", 10))
+        session.WaitUntil(Function() Not form.Visible, 10)
+        Assert.False(File.Exists(doomed))
+    End Sub
+
+    <Fact>
+    Public Sub Snapshot_WritesTheNextDataLineUnderAHeaderAndShowsTheNotice()
+        Dim snap As String = Path.Combine(session.ExportFolder, Guid.NewGuid().ToString("N") & ".csv")
+        Dim saved() As String = SaveLocations()
+        Try
+            session.OnUi(Sub() session.Main.savedSettings.SnapshotFileLocation = snap)
+            session.OnUi(Sub() session.Main.TakeaSnapshot.PerformClick())
+            ProbeSession.WaitFor(Function() File.Exists(snap) AndAlso File.ReadAllLines(snap).Length = 2, 10)
+            Dim notice As CalriRen.CustomMessageBox = session.WaitForForm(Of CalriRen.CustomMessageBox)(10)
+            Assert.StartsWith("Snapshot taken successfully", session.OnUi(Function() notice.Line1))
+            Dim lines() As String = File.ReadAllLines(snap)
+            Assert.Equal(ExpectedHeader(), lines(0))
+            Dim fields() As String = lines(1).Split(","c)
+            Dim n As Integer = Scrolled().Length
+            Assert.True(IsDate(fields(0) & " " & fields(1)), lines(1))
+            Assert.All(fields.Skip(2).Take(n), Sub(v) Assert.True(IsNumeric(v), lines(1)))
+            Assert.Equal("", fields(2 + n))
+        Finally
+            RestoreLocations(saved)
+        End Try
     End Sub
 
     <Fact>
@@ -60,6 +198,73 @@ Public Class SnapshotTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SnapshotAndAnnotate_OkWritesTheTypedAnnotationCancelLeavesItEmpty()
+        Dim snap As String = Path.Combine(session.ExportFolder, Guid.NewGuid().ToString("N") & ".csv")
+        Dim saved() As String = SaveLocations()
+        Try
+            session.OnUi(Sub() session.Main.savedSettings.SnapshotFileLocation = snap)
+            Annotate("near the bridge", True, 2)
+            Annotate("not kept", False, 3)
+            Dim n As Integer = Scrolled().Length
+            Dim lines() As String = File.ReadAllLines(snap)
+            Assert.Equal(ExpectedHeader(), lines(0))
+            Assert.Equal("near the bridge", lines(1).Split(","c)(2 + n))
+            Assert.Equal("", lines(2).Split(","c)(2 + n))
+        Finally
+            RestoreLocations(saved)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ViewSnapshotFile_ShowsTheRowsAndSaveAsCsvWritesThem()
+        Dim row As String = "06/03/2024,09:00:00,18.85,7.10,510.2,at the dock"
+        Dim snap As String = NewFile("viewed.csv", ExpectedHeader() & vbCrLf & row & vbCrLf & "06/03/2024,09:01:00,18.88,7.11,511.0," & vbCrLf)
+        Dim target As String = Path.Combine(session.ExportFolder, Guid.NewGuid().ToString("N") & ".csv")
+        Dim saved() As String = SaveLocations()
+        Try
+            session.OnUi(Sub() session.Main.savedSettings.SnapshotFileLocation = snap)
+            session.OnUi(Sub() session.Main.ViewSnapshotFile.PerformClick())
+            Dim view As CalriRen.ViewFile = WaitForView(session, snap, 10)
+            session.OnUi(Sub()
+                             Assert.Equal(2, view.ListView1.Items.Count)
+                             Assert.Equal("at the dock", view.ListView1.Items(0).SubItems(5).Text)
+                             Assert.True(view.Button1.Visible)
+                         End Sub)
+            session.Post(Sub() view.Button1.PerformClick())
+            AnswerFileDialog(session, target, 10)
+            ProbeSession.WaitFor(Function() File.Exists(target) AndAlso File.ReadAllText(target).Contains(row), 10)
+            Try
+                session.AnswerMessageBox("OK", 3)
+            Catch ex As TimeoutException
+            End Try
+            CloseView(session, view)
+        Finally
+            RestoreLocations(saved)
+        End Try
+    End Sub
+
+    Private Sub CreateNewOverExisting(ByVal existing As String, ByVal overwrite As Boolean)
+        Dim form As CalriRen.SSFileForm = OpenLocations()
+        session.Post(Sub() form.Button1.PerformClick())
+        AnswerFileDialog(session, existing, 10)
+        Assert.EndsWith("already exists. Do you want to overwrite it?", session.AnswerMessageBox("OK", 10))
+        Dim ask As CalriRen.AppendOverwrite = session.WaitForForm(Of CalriRen.AppendOverwrite)(10)
+        session.Post(Sub() If overwrite Then ask.Button1.PerformClick() Else ask.Button2.PerformClick())
+        If overwrite Then Assert.StartsWith("Delete file and start over", session.AnswerMessageBox("Yes", 10))
+        session.WaitUntil(Function() Not form.Visible, 10)
+    End Sub
+
+    Private Sub Annotate(ByVal text As String, ByVal ok As Boolean, ByVal linesAfter As Integer)
+        Dim snap As String = session.OnUi(Function() session.Main.savedSettings.SnapshotFileLocation)
+        session.WaitUntil(Function() session.Main.TakeaSnapshotWithAnnotate.Enabled, 10)
+        session.Post(Sub() session.Main.TakeaSnapshotWithAnnotate.PerformClick())
+        Dim form As CalriRen.AnnotateForm = session.WaitForForm(Of CalriRen.AnnotateForm)(10)
+        session.OnUi(Sub() form.TextBox1.Text = text)
+        session.Post(Sub() If ok Then form.Button1.PerformClick() Else form.Button2.PerformClick())
+        ProbeSession.WaitFor(Function() File.Exists(snap) AndAlso File.ReadAllLines(snap).Length = linesAfter, 10)
+    End Sub
+
     Private Sub SetCapture(ByVal isOn As Boolean)
         session.Post(Sub() session.Main.MenuItem5.PerformClick())
         Dim form As CalriRen.CaptureForm = session.WaitForForm(Of CalriRen.CaptureForm)(10)
@@ -74,6 +279,17 @@ Public Class SnapshotTests
 
     Private Function ExpectedHeader() As String
         Return "Date,Time," & String.Join(",", Scrolled().Select(Function(s) s.Replace("_", " "))) & ",Annotation"
+    End Function
+
+    Private Function NewFile(ByVal name As String, ByVal text As String) As String
+        Dim p As String = Path.Combine(session.ExportFolder, Guid.NewGuid().ToString("N").Substring(0, 8) & "-" & name)
+        File.WriteAllText(p, text)
+        Return p
+    End Function
+
+    Private Function OpenLocations() As CalriRen.SSFileForm
+        session.Post(Sub() session.Main.SetSnapshotLocation.PerformClick())
+        Return session.WaitForForm(Of CalriRen.SSFileForm)(10)
     End Function
 
     Private Function SaveLocations() As String()
