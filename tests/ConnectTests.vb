@@ -211,6 +211,7 @@ Public Class ExitTests
                          dialog.DateTimePicker1.Value = DateTime.Today.AddHours(1).AddMinutes(23).AddSeconds(45)
                          dialog.Button1.PerformClick()
                      End Sub)
+        session.WaitUntil(Function() session.Main.savedSettings.DOWarmupTime.TimeOfDay = New TimeSpan(1, 23, 45), 10)
         Dim port As CalriRen.SerialPort = session.Main.mantaPort
         session.Post(Sub() session.Main.MenuItem9.PerformClick())
         session.WaitForExit()
