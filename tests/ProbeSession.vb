@@ -152,8 +152,14 @@ Public Class ProbeSession
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' Forms are listed process-wide: this session's are closed, newest first, so that none is
+        ' left for the next session to find.
         Try
-            Main.BeginInvoke(New Action(Sub() Main.Close()))
+            OnUi(Sub()
+                     For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) Not x.InvokeRequired).Reverse().ToList()
+                         f.Close()
+                     Next
+                 End Sub)
         Catch ex As Exception
         End Try
         For Each p As Process In New Process() {probe, socat}
