@@ -234,10 +234,7 @@ Public Class SnapshotTests
             session.Post(Sub() view.Button1.PerformClick())
             AnswerFileDialog(session, target, 10)
             ProbeSession.WaitFor(Function() File.Exists(target) AndAlso File.ReadAllText(target).Contains(row), 10)
-            Try
-                session.AnswerMessageBox("OK", 3)
-            Catch ex As TimeoutException
-            End Try
+            Assert.Equal("All Files Written", session.AnswerMessageBox("OK", 10))
             CloseView(session, view)
         Finally
             RestoreLocations(saved)
