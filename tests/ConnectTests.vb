@@ -7,13 +7,9 @@ Public Class ConnectTests
         Me.session = session
     End Sub
 
-    Private Function Scrolled() As String()
-        Return File.ReadAllLines(Path.Combine(session.StateFolder, "scrolled.txt"))
-    End Function
-
     <Fact>
     Public Sub Connect_ShowsARowPerScrolledParameterWithTheProbesReadings()
-        Dim names() As String = Scrolled()
+        Dim names() As String = session.Scrolled()
         Dim readings() As String = File.ReadAllLines(Path.Combine(session.StateFolder, "readings.txt"))
         session.WaitUntil(Function() session.Main.ListView1.Items.Count = names.Length + 1, 30)
         session.OnUi(Sub()
@@ -88,7 +84,7 @@ Public Class ConnectTests
 
     <Fact>
     Public Sub Graphing_ShowsAGraphPerScrolledParameter()
-        Dim names() As String = Scrolled()
+        Dim names() As String = session.Scrolled()
         session.OnUi(Sub() session.Main.GraphingToolStripMenuItem.PerformClick())
         session.OnUi(Sub()
                          Dim graphs As CalriRen.Graphs = CalriRen.My.MyProject.Forms.Graphs
@@ -144,15 +140,15 @@ Public Class ConnectTests
 
     <Fact>
     Public Sub SensorsAndParams_OkWithAnotherSetRewritesTheProbesListAndTheTable()
-        Dim before() As String = Scrolled()
+        Dim before() As String = session.Scrolled()
         Dim dropped As String = before(before.Length - 1).Replace("_", " ")
         ChangeCheckedParameter(dropped, False)
-        ProbeSession.WaitFor(Function() Scrolled().Length = before.Length - 1, 20)
+        ProbeSession.WaitFor(Function() session.Scrolled().Length = before.Length - 1, 20)
         session.WaitUntil(Function() session.Main.ListView1.Items.Count = before.Length, 20)
         ChangeCheckedParameter(dropped, True)
-        ProbeSession.WaitFor(Function() Scrolled().Length = before.Length, 20)
+        ProbeSession.WaitFor(Function() session.Scrolled().Length = before.Length, 20)
         session.WaitUntil(Function() session.Main.ListView1.Items.Count = before.Length + 1, 20)
-        Assert.Equal(before.OrderBy(Function(n) n), Scrolled().OrderBy(Function(n) n))
+        Assert.Equal(before.OrderBy(Function(n) n), session.Scrolled().OrderBy(Function(n) n))
     End Sub
 
     Private Sub ChangeCheckedParameter(ByVal name As String, ByVal checked As Boolean)

@@ -15,20 +15,20 @@ Public Class DialogTests
         Dim f As CalriRen.VersionForm = Open(Of CalriRen.VersionForm)(session.Main.Manta2VersionToolStripMenuItem)
         Dim shown() As String = session.OnUi(Function() New String() {f.VersionLabel.Text, f.SerialNumberLabel.Text})
         session.OnUi(Sub() f.Button1.PerformClick())
-        Assert.Equal({Info("version"), Info("serial")}, shown)
+        Assert.Equal({session.ProbeInfo("version"), session.ProbeInfo("serial")}, shown)
     End Sub
 
     <Fact>
     Public Sub LoggingSetUp_ChangesTheProbesLogAndLoggingAppendsRowsAtThatInterval()
-        Dim oldFile As String = Info("logfile"), oldInterval As String = Info("loginterval")
+        Dim oldFile As String = session.ProbeInfo("logfile"), oldInterval As String = session.ProbeInfo("loginterval")
         Dim logPath As String = Path.Combine(session.StateFolder, "files", "DLGLOG")
         Try
             SetUpLogging("DLGLOG", "2")
-            Assert.Equal("off", Info("logging"))
+            Assert.Equal("off", session.ProbeInfo("logging"))
             Assert.Equal("Log OFF", session.OnUi(Function() session.Main.Logging.Text))
 
             session.OnUi(Sub() session.Main.Logging.PerformClick())
-            ProbeSession.WaitFor(Function() Info("logging") = "on", 15)
+            ProbeSession.WaitFor(Function() session.ProbeInfo("logging") = "on", 15)
             WaitIdle()
             Assert.Equal("Log ON", session.OnUi(Function() session.Main.Logging.Text))
             ProbeSession.WaitFor(Function() File.Exists(logPath) AndAlso File.ReadAllLines(logPath).Length >= 4, 20)
@@ -36,9 +36,9 @@ Public Class DialogTests
             Assert.StartsWith("DATE,TIME,", rows(0))
             Assert.InRange((RowTime(rows(3)) - RowTime(rows(2))).TotalSeconds, 2, 3)
         Finally
-            If Info("logging") = "on" Then
+            If session.ProbeInfo("logging") = "on" Then
                 session.OnUi(Sub() session.Main.Logging.PerformClick())
-                ProbeSession.WaitFor(Function() Info("logging") = "off", 15)
+                ProbeSession.WaitFor(Function() session.ProbeInfo("logging") = "off", 15)
                 WaitIdle()
             End If
             SetUpLogging(oldFile, oldInterval)
@@ -94,7 +94,7 @@ Public Class DialogTests
 
     <Fact>
     Public Sub TurbidityWipes_HighlightsTheChosenNumberAndSetsItOnTheProbe()
-        Dim oldWipes As String = Info("wipes")
+        Dim oldWipes As String = session.ProbeInfo("wipes")
         Dim f As CalriRen.TurbidityWipes = Open(Of CalriRen.TurbidityWipes)(session.Main.TurbidityWipesToolStripMenuItem)
         Dim colors() As Drawing.Color = session.OnUi(Function()
                                                         f.Button3.PerformClick()
@@ -104,7 +104,7 @@ Public Class DialogTests
         session.OnUi(Sub() f.Button9.PerformClick())
         Try
             Assert.Equal({Drawing.Color.DarkGray, Drawing.Color.Transparent}, colors)
-            ProbeSession.WaitFor(Function() Info("wipes") = "3", 15)
+            ProbeSession.WaitFor(Function() session.ProbeInfo("wipes") = "3", 15)
             WaitIdle()
         Finally
             f = Open(Of CalriRen.TurbidityWipes)(session.Main.TurbidityWipesToolStripMenuItem)
@@ -112,7 +112,7 @@ Public Class DialogTests
                              CType(f.Controls("Button" & oldWipes), Button).PerformClick()
                              f.Button9.PerformClick()
                          End Sub)
-            ProbeSession.WaitFor(Function() Info("wipes") = oldWipes, 15)
+            ProbeSession.WaitFor(Function() session.ProbeInfo("wipes") = oldWipes, 15)
             WaitIdle()
         End Try
     End Sub
@@ -120,14 +120,14 @@ Public Class DialogTests
     <Fact>
     Public Sub AutoShutdownTime_SendsTheMinutesToTheProbeAndKeepsTheTime()
         Dim old As DateTime = session.OnUi(Function() session.Main.savedSettings.TimeUntilShutdown)
-        Dim oldMinutes As String = Info("autooff")
+        Dim oldMinutes As String = session.ProbeInfo("autooff")
         Try
             Assert.Equal("", ChooseTime(session.Main.AutoShutDownTimeToolStripMenuItem, DateTime.Today.AddMinutes(25)))
-            ProbeSession.WaitFor(Function() Info("autooff") = "25", 15)
+            ProbeSession.WaitFor(Function() session.ProbeInfo("autooff") = "25", 15)
             Assert.Equal(DateTime.Today.AddMinutes(25), session.OnUi(Function() session.Main.savedSettings.TimeUntilShutdown))
         Finally
             ChooseTime(session.Main.AutoShutDownTimeToolStripMenuItem, DateTime.Today.AddMinutes(CDbl(oldMinutes)))
-            ProbeSession.WaitFor(Function() Info("autooff") = oldMinutes, 15)
+            ProbeSession.WaitFor(Function() session.ProbeInfo("autooff") = oldMinutes, 15)
             session.OnUi(Sub() session.Main.savedSettings.TimeUntilShutdown = old)
         End Try
     End Sub
@@ -183,7 +183,7 @@ Public Class DialogTests
                          f.IntervalTextBox.Text = interval
                          f.Button1.PerformClick()
                      End Sub)
-        ProbeSession.WaitFor(Function() Info("logfile") = name AndAlso Info("loginterval") = interval, 15)
+        ProbeSession.WaitFor(Function() session.ProbeInfo("logfile") = name AndAlso session.ProbeInfo("loginterval") = interval, 15)
         WaitIdle()
     End Sub
 
@@ -231,7 +231,7 @@ Public Class DialogTests
 
     Private Function ClockOffset() As Double
         Dim v As Double
-        Return If(Double.TryParse(Info("clockoffset"), NumberStyles.Float, CultureInfo.InvariantCulture, v), v, Double.NaN)
+        Return If(Double.TryParse(session.ProbeInfo("clockoffset"), NumberStyles.Float, CultureInfo.InvariantCulture, v), v, Double.NaN)
     End Function
 
     Private Shared Function RowTime(ByVal row As String) As DateTime
@@ -246,10 +246,5 @@ Public Class DialogTests
         Catch ex As IOException
             Return New List(Of String)
         End Try
-    End Function
-
-    Private Function Info(ByVal key As String) As String
-        Dim row As String = StateLines("info.txt").FirstOrDefault(Function(l) l.StartsWith(key & "="))
-        Return If(row Is Nothing, "", row.Substring(key.Length + 1).Trim())
     End Function
 End Class

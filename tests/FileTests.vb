@@ -138,8 +138,8 @@ Public Class FileTests
         Dim name As String = "SS" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpperInvariant()
         Try
             ChooseLogFile(name, False)
-            Assert.Equal("on", ProbeInfo("logging"))
-            Assert.Equal(name, ProbeInfo("logfile"))
+            Assert.Equal("on", session.ProbeInfo("logging"))
+            Assert.Equal(name, session.ProbeInfo("logfile"))
             Assert.True(File.Exists(ProbeFile(name)))
             Assert.Equal("Log ON", session.OnUi(Function() session.Main.Logging.Text))
         Finally
@@ -220,7 +220,7 @@ Public Class FileTests
         session.OnUi(Sub() If pick Then SelectRows(form.ListView1, name) Else form.TextBox1.Text = name)
         session.Post(Sub() form.Button1.PerformClick())
         Assert.Equal("Turn Logging On?", session.AnswerMessageBox("Yes", 10))
-        ProbeSession.WaitFor(Function() ProbeInfo("logging") = "on" AndAlso ProbeInfo("logfile") = name, 20)
+        ProbeSession.WaitFor(Function() session.ProbeInfo("logging") = "on" AndAlso session.ProbeInfo("logfile") = name, 20)
         session.WaitUntil(Function() session.Main.commandsToExecute = "", 20)
     End Sub
 
@@ -228,19 +228,9 @@ Public Class FileTests
         If session.OnUi(Function() session.Main.Logging.Text) = "Log ON" Then
             session.OnUi(Sub() session.Main.Logging.PerformClick())
         End If
-        ProbeSession.WaitFor(Function() ProbeInfo("logging") = "off", 20)
+        ProbeSession.WaitFor(Function() session.ProbeInfo("logging") = "off", 20)
         session.WaitUntil(Function() session.Main.commandsToExecute = "", 20)
     End Sub
-
-    Private Function ProbeInfo(ByVal key As String) As String
-        Try
-            For Each line As String In File.ReadAllLines(Path.Combine(session.StateFolder, "info.txt"))
-                If line.StartsWith(key & "=") Then Return line.Substring(key.Length + 1)
-            Next
-        Catch ex As IOException
-        End Try
-        Return Nothing
-    End Function
 
     Private Function ProbeFile(ByVal name As String) As String
         Return Path.Combine(session.StateFolder, "files", name)

@@ -59,12 +59,12 @@ Public Class GpsTests
         Try
             EnableGpsWithFix()
             session.OnUi(Sub() session.Main.savedSettings.SnapshotFileLocation = csv)
-            SetCapture(True)
+            session.SetCapture(True)
             ProbeSession.WaitFor(Function() File.Exists(csv) AndAlso File.ReadAllLines(csv).Length >= 2, 15)
-            SetCapture(False)
+            session.SetCapture(False)
             AssertGpsColumns(csv)
         Finally
-            If session.OnUi(Function() session.Main.captureIsOn) Then SetCapture(False)
+            If session.OnUi(Function() session.Main.captureIsOn) Then session.SetCapture(False)
             session.OnUi(Sub() session.Main.savedSettings.SnapshotFileLocation = "")
             DisableGps()
         End Try
@@ -85,17 +85,6 @@ Public Class GpsTests
     Private Sub EnableGpsWithFix()
         session.OnUi(Sub() session.Main.MenuItem3.PerformClick())
         session.WaitUntil(Function() CalriRen.My.MyProject.Forms.GPSForm.LatitudeLabel.Text = "45.500000", 10)
-    End Sub
-
-    ''' <summary>PDA > Automatic Snapshot..., On or Off, OK.</summary>
-    Private Sub SetCapture(ByVal isOn As Boolean)
-        session.Post(Sub() session.Main.MenuItem5.PerformClick())
-        Dim form As CalriRen.CaptureForm = session.WaitForForm(Of CalriRen.CaptureForm)(10)
-        session.OnUi(Sub()
-                         If isOn Then form.CaptureOn.Checked = True Else form.CaptureOff.Checked = True
-                         form.OK.PerformClick()
-                     End Sub)
-        session.WaitUntil(Function() Not form.Visible AndAlso session.Main.captureIsOn = isOn, 10)
     End Sub
 
     Private Sub DisableGps()

@@ -48,13 +48,32 @@ Public Class ProbeSession
         WaitUntil(Function() Main.ToolStripStatusLabel1.Text.StartsWith("SS: "), 90)
     End Sub
 
-    ''' <summary>A value of the stand-in's info.txt.</summary>
+    ''' <summary>A value of the stand-in's info.txt; Nothing while the stand-in is rewriting it.</summary>
     Public Function ProbeInfo(ByVal key As String) As String
-        For Each line As String In File.ReadAllLines(Path.Combine(StateFolder, "info.txt"))
-            If line.StartsWith(key & "=") Then Return line.Substring(key.Length + 1)
-        Next
+        Try
+            For Each line As String In File.ReadAllLines(Path.Combine(StateFolder, "info.txt"))
+                If line.StartsWith(key & "=") Then Return line.Substring(key.Length + 1)
+            Next
+        Catch ex As IOException
+        End Try
         Return Nothing
     End Function
+
+    ''' <summary>The stand-in's scrolled parameters, in order.</summary>
+    Public Function Scrolled() As String()
+        Return File.ReadAllLines(Path.Combine(StateFolder, "scrolled.txt"))
+    End Function
+
+    ''' <summary>PDA > Automatic Snapshot..., On or Off, OK.</summary>
+    Public Sub SetCapture(ByVal isOn As Boolean)
+        Post(Sub() Main.MenuItem5.PerformClick())
+        Dim form As CalriRen.CaptureForm = WaitForForm(Of CalriRen.CaptureForm)(10)
+        OnUi(Sub()
+                 If isOn Then form.CaptureOn.Checked = True Else form.CaptureOff.Checked = True
+                 form.OK.PerformClick()
+             End Sub)
+        WaitUntil(Function() Not form.Visible AndAlso Main.captureIsOn = isOn, 10)
+    End Sub
 
     Public Sub StartProbe()
         probe = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Probe.exe") & """ " & RunFolder & "/PROBE1 " & StateFolder) With {.UseShellExecute = False})

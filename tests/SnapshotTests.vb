@@ -153,7 +153,7 @@ Public Class SnapshotTests
             Dim lines() As String = File.ReadAllLines(snap)
             Assert.Equal(ExpectedHeader(), lines(0))
             Dim fields() As String = lines(1).Split(","c)
-            Dim n As Integer = Scrolled().Length
+            Dim n As Integer = session.Scrolled().Length
             Assert.True(IsDate(fields(0) & " " & fields(1)), lines(1))
             Assert.All(fields.Skip(2).Take(n), Sub(v) Assert.True(IsNumeric(v), lines(1)))
             Assert.Equal("", fields(2 + n))
@@ -183,15 +183,15 @@ Public Class SnapshotTests
         Dim saved() As String = SaveLocations()
         Try
             session.OnUi(Sub() session.Main.savedSettings.SnapshotFileLocation = snap)
-            SetCapture(True)
+            session.SetCapture(True)
             ProbeSession.WaitFor(Function() File.Exists(snap) AndAlso File.ReadAllLines(snap).Length >= 4, 15)
-            SetCapture(False)
+            session.SetCapture(False)
             Dim count As Integer = File.ReadAllLines(snap).Length
             Thread.Sleep(3000)
             Dim lines() As String = File.ReadAllLines(snap)
             Assert.Equal(count, lines.Length)
             Assert.Equal(ExpectedHeader(), lines(0))
-            Assert.All(lines.Skip(1), Sub(l) Assert.Equal(2 + Scrolled().Length, l.Split(","c).Length))
+            Assert.All(lines.Skip(1), Sub(l) Assert.Equal(2 + session.Scrolled().Length, l.Split(","c).Length))
         Finally
             session.OnUi(Sub() session.Main.captureIsOn = False)
             RestoreLocations(saved)
@@ -206,7 +206,7 @@ Public Class SnapshotTests
             session.OnUi(Sub() session.Main.savedSettings.SnapshotFileLocation = snap)
             Annotate("near the bridge", True, 2)
             Annotate("not kept", False, 3)
-            Dim n As Integer = Scrolled().Length
+            Dim n As Integer = session.Scrolled().Length
             Dim lines() As String = File.ReadAllLines(snap)
             Assert.Equal(ExpectedHeader(), lines(0))
             Assert.Equal("near the bridge", lines(1).Split(","c)(2 + n))
@@ -262,20 +262,8 @@ Public Class SnapshotTests
         ProbeSession.WaitFor(Function() File.Exists(snap) AndAlso File.ReadAllLines(snap).Length = linesAfter, 10)
     End Sub
 
-    Private Sub SetCapture(ByVal isOn As Boolean)
-        session.Post(Sub() session.Main.MenuItem5.PerformClick())
-        Dim form As CalriRen.CaptureForm = session.WaitForForm(Of CalriRen.CaptureForm)(10)
-        session.OnUi(Sub() If isOn Then form.CaptureOn.Checked = True Else form.CaptureOff.Checked = True)
-        session.Post(Sub() form.OK.PerformClick())
-        session.WaitUntil(Function() Not form.Visible, 10)
-    End Sub
-
-    Private Function Scrolled() As String()
-        Return File.ReadAllLines(Path.Combine(session.StateFolder, "scrolled.txt"))
-    End Function
-
     Private Function ExpectedHeader() As String
-        Return "Date,Time," & String.Join(",", Scrolled().Select(Function(s) s.Replace("_", " "))) & ",Annotation"
+        Return "Date,Time," & String.Join(",", session.Scrolled().Select(Function(s) s.Replace("_", " "))) & ",Annotation"
     End Function
 
     Private Function NewFile(ByVal name As String, ByVal text As String) As String
