@@ -254,7 +254,8 @@ Public Class SnapshotTests
 
     Private Sub Annotate(ByVal text As String, ByVal ok As Boolean, ByVal linesAfter As Integer)
         Dim snap As String = session.OnUi(Function() session.Main.savedSettings.SnapshotFileLocation)
-        session.WaitUntil(Function() session.Main.TakeaSnapshotWithAnnotate.Enabled, 10)
+        ' A click while a reply is still due (Save as CSV's "scr -on") loses the snapshot.
+        session.WaitUntil(Function() session.Main.TakeaSnapshotWithAnnotate.Enabled AndAlso session.Main.commandsToExecute = "", 15)
         session.Post(Sub() session.Main.TakeaSnapshotWithAnnotate.PerformClick())
         Dim form As CalriRen.AnnotateForm = session.WaitForForm(Of CalriRen.AnnotateForm)(10)
         session.OnUi(Sub() form.TextBox1.Text = text)
