@@ -34,7 +34,7 @@ Partial Class FolderBrowserDialog1
       '
       Me.Button1.Location = New System.Drawing.Point(152, 41)
       Me.Button1.Name = "Button1"
-      Me.Button1.Size = New System.Drawing.Size(85, 20)
+      Me.Button1.Size = New System.Drawing.Size(85, 23)
       Me.Button1.TabIndex = 1
       Me.Button1.Text = "New Folder"
       Me.Button1.Visible = False
@@ -43,7 +43,7 @@ Partial Class FolderBrowserDialog1
       '
       Me.Button2.Location = New System.Drawing.Point(152, 67)
       Me.Button2.Name = "Button2"
-      Me.Button2.Size = New System.Drawing.Size(85, 20)
+      Me.Button2.Size = New System.Drawing.Size(85, 23)
       Me.Button2.TabIndex = 2
       Me.Button2.Text = "OK"
       '
@@ -51,7 +51,7 @@ Partial Class FolderBrowserDialog1
       '
       Me.Button3.Location = New System.Drawing.Point(152, 93)
       Me.Button3.Name = "Button3"
-      Me.Button3.Size = New System.Drawing.Size(85, 20)
+      Me.Button3.Size = New System.Drawing.Size(85, 23)
       Me.Button3.TabIndex = 3
       Me.Button3.Text = "Cancel"
       '

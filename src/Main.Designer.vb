@@ -192,7 +192,7 @@ Partial Class Main
         '
         Me.TakeaSnapshot.Location = New System.Drawing.Point(4, 3)
         Me.TakeaSnapshot.Name = "TakeaSnapshot"
-        Me.TakeaSnapshot.Size = New System.Drawing.Size(115, 20)
+        Me.TakeaSnapshot.Size = New System.Drawing.Size(115, 23)
         Me.TakeaSnapshot.TabIndex = 3
         Me.TakeaSnapshot.Text = "Snapshot"
         '
@@ -232,7 +232,7 @@ Partial Class Main
         '
         Me.TakeaSnapshotWithAnnotate.Location = New System.Drawing.Point(122, 3)
         Me.TakeaSnapshotWithAnnotate.Name = "TakeaSnapshotWithAnnotate"
-        Me.TakeaSnapshotWithAnnotate.Size = New System.Drawing.Size(115, 20)
+        Me.TakeaSnapshotWithAnnotate.Size = New System.Drawing.Size(115, 23)
         Me.TakeaSnapshotWithAnnotate.TabIndex = 10
         Me.TakeaSnapshotWithAnnotate.Text = "SS && Annotate"
         '

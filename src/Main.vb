@@ -390,6 +390,7 @@ Public Class Main
                 Next
 
                 mantaInitialized = False
+                VersionForm.versionString = ""
                 ToolStripProgressBar1.Visible = True
                 ToolStripProgressBar1.Value = 0
                 parametersChanged = True
@@ -724,13 +725,16 @@ Public Class Main
                 SaveFileDialog1.FileName = ".csv"
             End If
             SaveFileDialog1.FilterIndex = 0
-            ' Cancel drops the whole list and ends the transfer.
+            ' Cancel drops the whole list and ends the transfer. The transfer's quiet ticks are
+            ' counted only once the name is chosen.
+            receivingFiles = False
             If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
                 stringOfFilesToGet = ""
                 HandleError("StartReceivingData", New System.Exception("SaveFileDialog Canceled."), TRACEONLY)
                 receivingFiles = False
                 Exit Sub
             End If
+            receivingFiles = True
             If SaveFileDialog1.FileName.LastIndexOfAny("\/".ToCharArray()) <> -1 Then
                 savedFileName = SaveFileDialog1.FileName.Substring((SaveFileDialog1.FileName.LastIndexOfAny("\/".ToCharArray()) + 1))
             Else
@@ -744,7 +748,7 @@ Public Class Main
             PathName = (savedSettings.exportFolderLocation + ("\" + savedFileName))
         End If
         ' WriteFile appends, so an old file of the same name is deleted first.
-        If File.Exists(PathName) Then
+        If File.Exists(PathName) And Not viewingFiles Then
             File.Delete(PathName)
         End If
         showedViewFile = False
@@ -995,8 +999,9 @@ Public Class Main
 
                                     resp = resp.Substring(resp.IndexOf(Chr(13)) + 1)
                                     ' Clear removes the columns as well as the items, so the three
-                                    ' columns are rebuilt below.
+                                    ' columns are rebuilt below and the rows by the next data line.
                                     ListView1.Clear()
+                                    parametersChanged = True
                                     Dim tokens() As String = paramString.Split(",")
 
                                     Dim t As Integer = 0
@@ -1018,10 +1023,10 @@ Public Class Main
                                         ListView1.Columns.Add(columnHeader)
                                         If t = 0 Then
                                             ' Widths are given for a 240-pixel screen and then
-                                            ' scaled, so 130 becomes 260 at 480 wide.
-                                            ListView1.Columns.Item(t).Width = CInt(130 * myWidth / 240)
+                                            ' scaled, so 115 becomes 230 at 480 wide.
+                                            ListView1.Columns.Item(t).Width = CInt(115 * myWidth / 240)
                                         Else
-                                            ListView1.Columns.Item(t).Width = CInt(80 * myWidth / 240)
+                                            ListView1.Columns.Item(t).Width = CInt(57 * myWidth / 240)
                                         End If
                                         t += 1
                                     End While
@@ -2653,9 +2658,9 @@ Public Class Main
 
                                     Catch ex As Exception
 
-                                        ' On a failed open the row is not written. OK queues
-                                        ' "snapshot" again, so the next data line is tried. Cancel
-                                        ' leaves the queue empty.
+                                        ' On a failed open the row is not written and the text
+                                        ' built for it is dropped. OK queues "snapshot" again, so
+                                        ' the next data line is tried. Cancel leaves the queue empty.
                                         CustomMessageBox.Line1 = "Access denied. Close the snapshot file if open."
                                         CustomMessageBox.Line2 = "Click OK to try again, or Cancel."
                                         CustomMessageBox.HelpText = ("The file may be in use by another program.  Or your logon may not be authorized to write to this file.")
@@ -2663,6 +2668,7 @@ Public Class Main
                                         If CustomMessageBox.ShowDialog = DialogResult.OK Then ' Try again
                                             commandsToExecute = "snapshot"
                                         End If
+                                        keepReceivedString = ""
                                         Exit Sub
                                     End Try
                                     ' Row layout is readings, then the annotation (empty unless

@@ -35,7 +35,7 @@ Partial Class Notify
         Me.Button1.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Button1.Location = New System.Drawing.Point(84, 228)
         Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(72, 20)
+        Me.Button1.Size = New System.Drawing.Size(72, 23)
         Me.Button1.TabIndex = 1
         Me.Button1.Text = "OK"
         '

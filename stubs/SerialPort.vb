@@ -1,7 +1,8 @@
-' Stand-in for two behaviours of System.IO.Ports.SerialPort under Mono on Linux: Mono never raises
-' DataReceived there, and its Open always sets DTR, which fails on a pseudo-terminal (no modem lines).
-' This class inherits the real port, raises DataReceived itself when bytes are waiting, and where the
-' port has no modem lines opens it without DTR.
+' Stand-in for three behaviours of System.IO.Ports.SerialPort under Mono on Linux: Mono never raises
+' DataReceived there, its Open always sets DTR, which fails on a pseudo-terminal (no modem lines),
+' and its ReadExisting blocks until data comes when nothing waits. This class inherits the real port,
+' raises DataReceived itself when bytes are waiting, where the port has no modem lines opens it
+' without DTR, and returns "" from ReadExisting when nothing waits, as .NET's does.
 Public Class SerialPort
     Inherits System.IO.Ports.SerialPort
 
@@ -20,6 +21,13 @@ Public Class SerialPort
         Catch ex As Exception
         End Try
     End Sub
+
+    Public Shadows Function ReadExisting() As String
+        If BytesToRead = 0 Then
+            Return ""
+        End If
+        Return MyBase.ReadExisting()
+    End Function
 
     ''' <summary>
     ''' Opens the port with DTR as set. Where setting it fails for want of modem lines, the port is

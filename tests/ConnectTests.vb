@@ -23,6 +23,8 @@ Public Class ConnectTests
                          Next
                      End Sub)
         Assert.StartsWith("SS: ", session.OnUi(Function() session.Main.ToolStripStatusLabel1.Text))
+        ' Parameter, Value and Average all fit in the list, which shows no horizontal scroll bar.
+        Assert.InRange(session.OnUi(Function() session.Main.ListView1.Columns.Cast(Of ColumnHeader)().Sum(Function(c) c.Width)), 1, session.OnUi(Function() session.Main.ListView1.ClientSize.Width))
     End Sub
 
     <Fact>
@@ -74,12 +76,15 @@ Public Class ConnectTests
     Public Sub NoProbe_ReadingsTurnToStarsAndComeBackWhenTheProbeRestarts()
         session.StopProbe()
         Try
-            session.WaitUntil(Function() session.Main.ListView1.Items(1).SubItems(1).Text = "***", 40)
+            session.WaitUntil(Function() session.Main.ListView1.Items(1).SubItems(1).Text = "***" And CalriRen.My.MyProject.Forms.VersionForm.versionString = "", 40)
         Finally
             session.StartProbe()
         End Try
         session.WaitUntil(Function() IsNumeric(session.Main.ListView1.Items(1).SubItems(1).Text), 40)
-        session.WaitUntil(Function() session.Main.ToolStripStatusLabel1.Text.StartsWith("SS: ") And session.Main.commandsToExecute = "", 60)
+        ' Start-up runs again: its "ver" records the version anew, the progress bar goes, and the
+        ' table it clears fills again.
+        session.WaitUntil(Function() CalriRen.My.MyProject.Forms.VersionForm.versionString = session.ProbeInfo("version") And Not session.Main.ToolStripProgressBar1.Visible, 60)
+        session.WaitUntil(Function() session.Main.ToolStripStatusLabel1.Text.StartsWith("SS: ") And session.Main.commandsToExecute = "" AndAlso session.Main.ListView1.Items.Count > 1 AndAlso IsNumeric(session.Main.ListView1.Items(1).SubItems(1).Text), 60)
     End Sub
 
     <Fact>

@@ -24,8 +24,15 @@ Public Class FileTests
             Dim form As CalriRen.FileForm = OpenFiles(session.Main.ManageMantaFilesToolStripMenuItem)
             session.OnUi(Sub() SelectRows(form.ListView1, "LOG01", "SITE_A"))
             session.Post(Sub() form.Button1.PerformClick())
+            ' A user takes more than three seconds over Save As.
+            Threading.Thread.Sleep(4500)
             AnswerFileDialog(session, Path.Combine(folder, "LOG01.csv"), 10)
             Assert.Equal("All Files Written", session.AnswerMessageBox("OK", 30))
+            ' Viewing a file leaves its exported copy in place.
+            session.WaitUntil(Function() session.Main.commandsToExecute = "", 15)
+            session.OnUi(Sub() SelectRows(form.ListView1, "SITE_A"))
+            session.Post(Sub() form.Button2.PerformClick())
+            CloseView(session, WaitForView(session, "Viewing SITE_A", 20))
             CloseFiles(form)
             Dim first As String = File.ReadAllText(Path.Combine(folder, "LOG01.csv"))
             Dim second As String = File.ReadAllText(Path.Combine(folder, "SITE_A"))

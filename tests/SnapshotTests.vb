@@ -163,6 +163,32 @@ Public Class SnapshotTests
     End Sub
 
     <Fact>
+    Public Sub Snapshot_AccessDeniedThenOk_WritesTheNextDataLine()
+        Dim snap As String = Path.Combine(session.ExportFolder, Guid.NewGuid().ToString("N") & ".csv")
+        Dim saved() As String = SaveLocations()
+        Directory.CreateDirectory(snap)
+        Try
+            session.OnUi(Sub() session.Main.savedSettings.SnapshotFileLocation = snap)
+            ' The box is the notice's form: an earlier snapshot's notice must have closed itself.
+            session.WaitUntil(Function() session.Main.commandsToExecute = "" AndAlso Not Application.OpenForms.OfType(Of CalriRen.CustomMessageBox)().Any(Function(f) f.Visible), 15)
+            session.OnUi(Sub() session.Main.TakeaSnapshot.PerformClick())
+            Dim denied As CalriRen.CustomMessageBox = Nothing
+            session.WaitUntil(Function()
+                                  denied = Application.OpenForms.OfType(Of CalriRen.CustomMessageBox)().FirstOrDefault(Function(f) f.Visible AndAlso f.Line1.StartsWith("Access denied"))
+                                  Return denied IsNot Nothing
+                              End Function, 15)
+            Directory.Delete(snap)
+            session.OnUi(Sub() denied.Button1.PerformClick())
+            ProbeSession.WaitFor(Function() File.Exists(snap) AndAlso File.ReadAllLines(snap).Length = 2, 15)
+            Dim lines() As String = File.ReadAllLines(snap)
+            Assert.Equal(ExpectedHeader(), lines(0))
+            Assert.True(IsDate(lines(1).Split(","c)(0) & " " & lines(1).Split(","c)(1)), lines(1))
+        Finally
+            RestoreLocations(saved)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Snapshot_WithNoSnapshotFileChosen_WritesNothing()
         Dim saved() As String = SaveLocations()
         Dim before() As String = Directory.GetFiles(session.ExportFolder)

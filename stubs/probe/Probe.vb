@@ -1,6 +1,7 @@
 ' Probe stand-in: plays the water-quality probe (Manta 2) on one end of a socat pty pair, answering
-' as /work/shared/PROBE.md describes. Every answer is computed from the state folder and from what
-' was sent; every change is written back to the state folder, and nothing is written elsewhere.
+' as the probe's serial conversation goes (the commands src/Main.vb sends and the replies it reads).
+' Every answer is computed from the state folder and from what was sent; every change is written
+' back to the state folder, and nothing is written elsewhere.
 '
 '   mono Probe.exe <pty path> <state folder>
 '
@@ -327,10 +328,10 @@ Module ProbeStandIn
         SyncLock Gate
             Dim now As DateTime = DateTime.Now
             If calParam IsNot Nothing AndAlso now >= nextCal Then
-                Send("#DATA: " & Stamp() & "," & Info("circ") & "," & Reading(calParam, Nothing) & vbCrLf)
+                Send("#DATA: " & Stamp() & "," & Circ() & Reading(calParam, Nothing) & vbCrLf)
                 nextCal = now.AddSeconds(1)
             ElseIf calParam Is Nothing AndAlso scrolling AndAlso now >= nextScroll Then
-                Send("#DATA: " & Stamp() & "," & Info("circ") & "," & Values() & vbCrLf)
+                Send("#DATA: " & Stamp() & "," & Circ() & Values() & vbCrLf)
                 nextScroll = nextScroll.AddSeconds(Num(Info("scrollinterval")))
                 If nextScroll < now Then nextScroll = now.AddSeconds(Num(Info("scrollinterval")))
             End If
@@ -372,6 +373,11 @@ Module ProbeStandIn
 
     Function ProbeNow() As DateTime
         Return DateTime.Now.AddSeconds(Num(Info("clockoffset")))
+    End Function
+
+    ''' <summary>The circulator field and its comma; versions before 2.2 send none.</summary>
+    Function Circ() As String
+        Return If(Num(Info("version")) >= 2.2, Info("circ") & ",", "")
     End Function
 
     Function Stamp() As String
