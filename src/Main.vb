@@ -625,8 +625,8 @@ Public Class Main
 #Region "Com Port Functions"
     ''' <summary>
     ''' Writes a command to the probe followed by CR LF. Every write clears needToSendKeepAlive, so
-    ''' a keep-alive goes out only after a quiet period. Every write also arms comTimeoutTimer, so
-    ''' an unanswered head of the queue is sent again.
+    ''' a keep-alive goes out only after a quiet period. Every write also restarts comTimeoutTimer,
+    ''' so a head of the queue left unanswered for its whole interval is sent again.
     ''' </summary>
     Public Sub SendSerialData(ByVal data As String)
         Dim rcvData As Integer
@@ -671,6 +671,7 @@ Public Class Main
                     Else
                         mantaPort.Write(data + Chr(13) + Chr(10))
                     End If
+                    comTimeoutTimer.Enabled = False
                     comTimeoutTimer.Enabled = True
 
                 Else
