@@ -36,7 +36,12 @@ Public Class ProbeSession
     ''' <summary>Starts the program's default Main form on a new UI thread and waits until it is connected.</summary>
     Public Sub StartProgram()
         Dim ready As New ManualResetEvent(False)
+        ' Windows Forms opens its display first, as in the program's own start (EnableVisualStyles).
+        ' Made first, Main's font opens and closes an X connection (the display's DPI); as Xvfb's
+        ' only client it makes the server reset, Windows Forms' connection right after can be
+        ' refused, and its failed type initializer then fails every later Main in the process.
         uiThread = New Thread(Sub()
+                                  Application.EnableVisualStyles()
                                   Main = CalriRen.My.MyProject.Forms.Main
                                   AddHandler Main.Shown, Sub() ready.Set()
                                   Application.Run(Main)
