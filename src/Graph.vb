@@ -9,8 +9,8 @@ Public Class Graph
     Public sensorTitle As String                                ' Summary information about this graph.
     Public scalingFactor As Decimal
     ''' <summary>
-    ''' With NUMOFPOINTS as the upper bound this holds 101 elements, 0 to 100. The wrapped drawing
-    ''' loop reads index NUMOFPOINTS, so the extra slot keeps it in range. The size is fixed when
+    ''' With NUMOFPOINTS as the upper bound this holds 101 elements, 0 to 100, and Main's ring uses
+    ''' them all: currentStart runs from 0 to NUMOFPOINTS before it wraps. The size is fixed when
     ''' the graph is created, so changing NUMOFPOINTS later does not resize it.
     ''' </summary>
     Public dataSet(NUMOFPOINTS) As Decimal                      ' This holds the data points to be plotted.
@@ -38,8 +38,8 @@ Public Class Graph
             currentScaleUpper = dataSet(Graphs.currentStart - 1) + scalingFactor
             currentScaleLower = dataSet(Graphs.currentStart - 1) - scalingFactor
         Else
-            currentScaleUpper = dataSet(Graphs.currentStart) + scalingFactor
-            currentScaleLower = dataSet(Graphs.currentStart) - scalingFactor
+            currentScaleUpper = dataSet(NUMOFPOINTS) + scalingFactor
+            currentScaleLower = dataSet(NUMOFPOINTS) - scalingFactor
         End If
 
         GraphSensorType.Text = sensorTitle      ' Set the title of this graph box accordingly.
@@ -54,7 +54,7 @@ Public Class Graph
         If Not Graphs.graphArrayFull Then
             lastIndex = Graphs.currentStart - 1
         Else
-            lastIndex = NUMOFPOINTS - 1
+            lastIndex = NUMOFPOINTS
         End If
 
         ' Fewer than two points cannot form a line, so nothing is plotted and the labels keep
@@ -108,13 +108,13 @@ Public Class Graph
             If (Graphs.graphArrayFull) Then
                 ' Shift the rest of the points so that we have a continous line connecting from the beginning (eg. this is the same thing just pushed to the end)
 
-                For i As Integer = (NUMOFPOINTS - 1) To Graphs.currentStart Step -1
+                ' Unless currentStart is 0, the first segment links the top slot to index 0.
+                For i As Integer = (NUMOFPOINTS - 1 + Math.Sign(Graphs.currentStart)) To Graphs.currentStart Step -1
 
                     NEWvalue = (dataSet(i) - currentScaleLower) / downScale    ' Always get prev vl scaled
                     NEWvalue = GraphPicture1.Bottom - (NEWvalue * GraphPicture1.Height) - 1      ' Calculate previous point
 
-                    ' On the first pass this reads dataSet(NUMOFPOINTS), the extra element.
-                    XX = (dataSet(i + 1) - currentScaleLower) / downScale
+                    XX = (dataSet((i + 1) Mod (NUMOFPOINTS + 1)) - currentScaleLower) / downScale
                     XX = GraphPicture1.Bottom - (XX * GraphPicture1.Height) - 1
                     GraphicMeLine.DrawLine(BpenToScreenRatio, CInt(currentOffset - locationOffset), CInt(NEWvalue), CInt(currentOffset), CInt(XX))
                     currentOffset = currentOffset - locationOffset
@@ -127,14 +127,19 @@ Public Class Graph
             GraphMaxLabel.Text = graphScale(currentScaleUpper)
             ' Show the latest data point as opposed to data at curernt screen
             If Graphs.currentStart = 0 Then
-                ' The newest reading is the one before currentStart.
-                GraphCurLabel.Text = graphScale(dataSet(0))
+                ' The newest reading is the one before currentStart, in the top slot.
+                GraphCurLabel.Text = graphScale(dataSet(NUMOFPOINTS))
             Else
                 GraphCurLabel.Text = graphScale(dataSet(Graphs.currentStart - 1))
             End If
             GraphMinLabel.Text = graphScale(currentScaleLower)
 
         End If
+        GreenPen.Dispose()
+        RedPen.Dispose()
+        BpenToScreenRatio.Dispose()
+        GraphBrush.Dispose()
+        GraphicMeLine.Dispose()
 
 
     End Sub

@@ -75,6 +75,7 @@ Public Class Graphs
             currentStart = 0
             For index = 0 To (GraphArray.Length - 1)
                 Me.Controls.Remove(GraphArray(index))
+                If GraphArray(index) IsNot Nothing Then GraphArray(index).Dispose()
                 GraphArray(index) = Nothing
             Next
         Catch ex As Exception
@@ -188,7 +189,7 @@ Public Class Graphs
         Try
             If (GraphArray(0) Is Nothing) Then
                 For NavIndex = 0 To VScrollBar1.Maximum
-                    GraphArray(NavIndex).Hide()
+                    If GraphArray(NavIndex) IsNot Nothing Then GraphArray(NavIndex).Hide()
                 Next
             Else
 

@@ -248,8 +248,8 @@ Public Class Main
                     For Each t In tempControl.Controls
                         t.Left = CInt(t.Left * myWidth / 240)
                         t.Top = CInt(t.Top * myHeight / 320)
-                        tempControl.Height = CInt(tempControl.Height * myHeight / 320)
-                        tempControl.Width = CInt(tempControl.Width * myWidth / 240)
+                        t.Height = CInt(t.Height * myHeight / 320)
+                        t.Width = CInt(t.Width * myWidth / 240)
                     Next
 
                     If tempControl.Name = "ListView1" Then
@@ -461,7 +461,7 @@ Public Class Main
 
                 ' Only the first line is used. It lists ports separated by commas.
                 tmp = GetFileContents("\My Documents\comsettings.txt")
-                tmp = tmp.Substring(0, tmp.IndexOf(Chr(13)))
+                tmp = tmp.Split(Chr(13))(0)
             Else
                 ' No, set default value
                 tmp = "COM1"
@@ -679,6 +679,7 @@ Public Class Main
                     ' is.
                     myListener.WriteLine("Cannot write: " + data + ".  No port open.")
                 End If
+                data = dataStr
             Loop While dataStr.Length > 0
         Catch exc As Exception
             HandleError(Me.Name, exc, TRACEONLY)
@@ -1390,6 +1391,7 @@ Public Class Main
                             HandleError("File Manager", New System.Exception("failed: " + keepReceivedString), SHOWMSG)
                             commandsToExecute = "dir"
                             SendSerialData(commandsToExecute)
+                            Exit Sub
 
                         Else
                             keepReceivedString = ""
@@ -1694,7 +1696,13 @@ Public Class Main
 
     Private Sub SetSnapshotLocation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetSnapshotLocation.Click
         SSFileForm.InitFileList()
-        Dim files As String() = Directory.GetFiles(savedSettings.exportFolderLocation)
+        Dim files As String()
+        Try
+            files = Directory.GetFiles(savedSettings.exportFolderLocation)
+        Catch exc As Exception
+            HandleError(Me.Name, exc, SHOWMSG + LOGASEXC)
+            Exit Sub
+        End Try
         Dim fileName As String
         Dim writeTime As DateTime
         For Each fileName In files
@@ -2630,6 +2638,8 @@ Public Class Main
                                                 End While
                                                 keepReceivedString = keep
 
+                                            Else
+                                                keepReceivedString = String.Join(",", snapshotTokens)
                                             End If
                                         End If
                                         If annotateSnapshot Then

@@ -69,9 +69,7 @@ Public Class SSFileForm
                     Main.savedSettings.exportFolderLocation = "\My Documents"
                 End If
 
-                ' The existence check uses the dialog's FileName, not the SnapshotFileLocation
-                ' just built.
-                If System.IO.File.Exists(SaveFileDialog1.FileName) Then
+                If System.IO.File.Exists(Main.savedSettings.SnapshotFileLocation) Then
                     ' This places the dialog 100 pixels left of and below the screen centre, so on
                     ' a 240-wide screen Left is 20.
                     AppendOverwrite.Left = CInt(Screen.PrimaryScreen.Bounds.Width() / 2 - 100)
@@ -90,7 +88,7 @@ Public Class SSFileForm
                             End If
                         End While
                         If dr = DialogResult.Yes Then
-                            System.IO.File.Delete(SaveFileDialog1.FileName)
+                            System.IO.File.Delete(Main.savedSettings.SnapshotFileLocation)
                         End If
                     End If
                 End If
@@ -159,12 +157,17 @@ Public Class SSFileForm
         For Each i As Integer In ListView1.SelectedIndices
             Dim row As ListViewItem = ListView1.Items(i)
             filename = row.Text
-            If filename.Length > 0 Then
-                listFormToLeft = System.IO.File.OpenText(filename)
-                File = File.Replace(Chr(10), "")
-                File = listFormToLeft.ReadToEnd
-                listFormToLeft.Close()
-            End If
+            Try
+                If filename.Length > 0 Then
+                    listFormToLeft = System.IO.File.OpenText(filename)
+                    File = listFormToLeft.ReadToEnd
+                    File = File.Replace(Chr(10), "")
+                    listFormToLeft.Close()
+                End If
+            Catch ex As Exception
+                Main.HandleError(Me.Name, ex, Main.LOGASEVENT)
+                Exit Sub
+            End Try
             viewForm.Visible = True
             If filename.IndexOf("\") <> -1 Then
                 viewForm.Text = filename.Substring(filename.LastIndexOf("\") + 1)

@@ -194,7 +194,7 @@ Public Class SensorInfo
                         ' Set even when the parameter is already listed, so the sensor is not
                         ' added again as an unassigned row.
                         paramPutIn = True
-                        If paramsPutIn.IndexOf(localParams(i)) = -1 Then 'If the paramName is not already there then add it
+                        If Array.IndexOf(paramsPutIn.Split(","c), localParams(i)) = -1 Then 'If the paramName is not already there then add it
                             paramsPutIn = paramsPutIn & localParams(i) & ","
 
                             lvi = New ListViewItem(New String() {localParams(i), tempArray(0), tempArray(4), tempArray(6), tempArray(5), tempArray(1)})
@@ -222,7 +222,7 @@ Public Class SensorInfo
             While i < localParams.Length
                 'If we haven't added the localParams to the listview already and we're not already
                 'in between on the line then add this blank line 
-                If (Not paramsPutIn.StartsWith(localParams(i))) And paramsPutIn.IndexOf("," & localParams(i)) = -1 Then
+                If Array.IndexOf(paramsPutIn.Split(","c), localParams(i)) = -1 Then
                     paramsPutIn = paramsPutIn & localParams(i) & ","
                     ' Put in an unchecked entry with no detail for custom parameters
                     lvi = New ListViewItem(New String() {localParams(i), "none"})

@@ -45,31 +45,33 @@ Public Class ConnectTests
     End Sub
 
     <Fact>
-    Public Sub NoProbe_WithoutComSettingsTriesCom1AndShowsTheGuidance()
+    Public Sub NoProbe_TriesCom1WithoutComSettingsOrItsOneUnendedLineAndShowsTheGuidance()
         Dim settings As String = File.ReadAllText("/My Documents/comsettings.txt")
-        File.Delete("/My Documents/comsettings.txt")
-        Dim second As CalriRen.Main = Nothing
-        Try
-            session.OnUi(Sub()
-                             second = New CalriRen.Main
-                             second.Show()
-                         End Sub)
-            session.WaitUntil(Function() CalriRen.My.MyProject.Forms.Notify.Visible, 15)
-            session.OnUi(Sub()
-                             Assert.StartsWith("Cannot open COM1.", CalriRen.My.MyProject.Forms.Notify.Label1.Text)
-                             Assert.Contains("COM1", second.ToolStripStatusLabel1.Text)
-                             Assert.False(second.mantaPort.IsOpen)
-                         End Sub)
-        Finally
-            session.OnUi(Sub()
-                             For Each timerName As String In New String() {"initTimeoutTimer", "keepAliveTimer", "comTimeoutTimer", "mainTimer"}
-                                 CType(GetType(CalriRen.Main).GetField("_" & timerName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(second), Timer).Enabled = False
-                             Next
-                             second.Close()
-                             CalriRen.My.MyProject.Forms.Notify.Button1.PerformClick()
-                         End Sub)
-            File.WriteAllText("/My Documents/comsettings.txt", settings)
-        End Try
+        For Each port As String In New String() {"COM1", session.RunFolder & "/COM9"}
+            If port = "COM1" Then File.Delete("/My Documents/comsettings.txt") Else File.WriteAllText("/My Documents/comsettings.txt", port)
+            Dim second As CalriRen.Main = Nothing
+            Try
+                session.OnUi(Sub()
+                                 second = New CalriRen.Main
+                                 second.Show()
+                             End Sub)
+                session.WaitUntil(Function() CalriRen.My.MyProject.Forms.Notify.Visible, 15)
+                session.OnUi(Sub()
+                                 Assert.StartsWith("Cannot open " & port & ".", CalriRen.My.MyProject.Forms.Notify.Label1.Text)
+                                 Assert.Contains(port, second.ToolStripStatusLabel1.Text)
+                                 Assert.False(second.mantaPort.IsOpen)
+                             End Sub)
+            Finally
+                session.OnUi(Sub()
+                                 For Each timerName As String In New String() {"initTimeoutTimer", "keepAliveTimer", "comTimeoutTimer", "mainTimer"}
+                                     CType(GetType(CalriRen.Main).GetField("_" & timerName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(second), Timer).Enabled = False
+                                 Next
+                                 second.Close()
+                                 CalriRen.My.MyProject.Forms.Notify.Button1.PerformClick()
+                             End Sub)
+                File.WriteAllText("/My Documents/comsettings.txt", settings)
+            End Try
+        Next
     End Sub
 
     <Fact>
@@ -91,15 +93,18 @@ Public Class ConnectTests
     Public Sub Graphing_ShowsAGraphPerScrolledParameter()
         Dim names() As String = session.Scrolled()
         session.OnUi(Sub() session.Main.GraphingToolStripMenuItem.PerformClick())
+        Dim graphs As CalriRen.Graphs = session.OnUi(Function() CalriRen.My.MyProject.Forms.Graphs)
         session.OnUi(Sub()
-                         Dim graphs As CalriRen.Graphs = CalriRen.My.MyProject.Forms.Graphs
                          Assert.True(graphs.Visible)
                          For i As Integer = 0 To names.Length - 1
                              Assert.Equal(names(i).Replace("_", " "), graphs.GraphArray(i).sensorTitle)
                          Next
                          Assert.True(graphs.GraphArray(0).Visible And graphs.GraphArray(1).Visible)
-                         graphs.Button2.PerformClick()
                      End Sub)
+        ' Once the ring has wrapped back to slot 0, the newest reading is in the top slot.
+        Dim scale As Reflection.MethodInfo = GetType(CalriRen.Graph).GetMethod("graphScale", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        session.WaitUntil(Function() graphs.graphArrayFull And graphs.currentStart = 0 AndAlso graphs.GraphArray(0).GraphCurLabel.Text = scale.Invoke(graphs.GraphArray(0), New Object() {graphs.GraphArray(0).dataSet(graphs.GraphArray(0).NUMOFPOINTS)}).ToString(), 250)
+        session.OnUi(Sub() graphs.Button2.PerformClick())
     End Sub
 
     <Fact>
@@ -154,6 +159,19 @@ Public Class ConnectTests
         ProbeSession.WaitFor(Function() session.Scrolled().Length = before.Length, 20)
         session.WaitUntil(Function() session.Main.ListView1.Items.Count = before.Length + 1, 20)
         Assert.Equal(before.OrderBy(Function(n) n), session.Scrolled().OrderBy(Function(n) n))
+    End Sub
+
+    <Fact>
+    Public Sub SensorsAndParams_ListsAParameterWhoseNameIsInsideAnothersAndACustomOneThatBeginsOne()
+        session.Post(Sub() session.Main.SensorInfoToolStripMenuItem.PerformClick())
+        Dim dialog As CalriRen.SensorInfo = session.WaitForForm(Of CalriRen.SensorInfo)(10)
+        session.OnUi(Sub()
+                         Dim rows() As ListViewItem = dialog.ListView1.Items.Cast(Of ListViewItem)().ToArray()
+                         Assert.Equal("PH", rows.Single(Function(r) r.Text = "pH").SubItems(1).Text)
+                         Assert.Equal("none", rows.Single(Function(r) r.Text = "Temp").SubItems(1).Text)
+                         dialog.CanButton.PerformClick()
+                     End Sub)
+        session.WaitUntil(Function() Not dialog.Visible, 10)
     End Sub
 
     Private Sub ChangeCheckedParameter(ByVal name As String, ByVal checked As Boolean)

@@ -19,10 +19,19 @@ Public Class ProbeSession
     Private uiThread As Thread
 
     Public Sub New()
+        Me.New(Nothing)
+    End Sub
+
+    ''' <summary>A session whose probe reports that version; Nothing keeps the example state's.</summary>
+    Protected Sub New(ByVal version As String)
         StateFolder = Path.Combine(RunFolder, "state")
         ExportFolder = Path.Combine(RunFolder, "export")
         Directory.CreateDirectory(ExportFolder)
         CopyFolder(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "state"), StateFolder)
+        If version IsNot Nothing Then File.AppendAllText(Path.Combine(StateFolder, "info.txt"), "version=" & version & vbLf)
+        ' A parameter whose name sits inside a scrolled one's, and a custom one whose name begins one.
+        File.AppendAllText(Path.Combine(StateFolder, "params.txt"), "pH,units,PH,-,0.5," & vbLf)
+        File.WriteAllText(Path.Combine(StateFolder, "custom.txt"), "Temp,Temp_deg_C*1.8+32" & vbLf)
         Directory.CreateDirectory("/My Documents")
         File.Delete("/My Documents/gps.txt")
         File.WriteAllText("/My Documents/comsettings.txt", RunFolder & "/COM1" & vbCrLf)

@@ -75,6 +75,12 @@ Public Class SnapshotTests
             AnswerFileDialog(session, created, 10)
             session.WaitUntil(Function() Not form.Visible, 10)
             Assert.Equal(created, session.OnUi(Function() session.Main.savedSettings.SnapshotFileLocation))
+            ' An export folder that is gone is reported, and the list is not opened.
+            Dim gone As String = Path.Combine(session.ExportFolder, "gone")
+            session.OnUi(Sub() session.Main.savedSettings.exportFolderLocation = gone)
+            session.Post(Sub() session.Main.SetSnapshotLocation.PerformClick())
+            Assert.Contains(gone, session.AnswerMessageBox("OK", 10))
+            Assert.False(session.OnUi(Function() Application.OpenForms.OfType(Of CalriRen.SSFileForm)().Any(Function(f) f.Visible)))
         Finally
             RestoreLocations(saved)
         End Try
@@ -125,6 +131,10 @@ Public Class SnapshotTests
                          Assert.Equal("18.85", view.ListView1.Items(0).SubItems(2).Text)
                      End Sub)
         CloseView(session, view)
+        ' A listed file that is gone by the time View is pressed is reported.
+        File.Delete(shown)
+        session.Post(Sub() form.Button3.PerformClick())
+        Assert.Contains(shown, session.AnswerMessageBox("OK", 10))
         session.Post(Sub() form.Button5.PerformClick())
         session.WaitUntil(Function() Not form.Visible, 10)
     End Sub
@@ -313,5 +323,42 @@ Public Class SnapshotTests
                          session.Main.savedSettings.SnapshotFileLocation = saved(0)
                          session.Main.savedSettings.exportFolderLocation = saved(1)
                      End Sub)
+    End Sub
+End Class
+
+''' <summary>A probe before version 2.2, whose data lines carry no circulator field.</summary>
+Public Class OldProbeSession
+    Inherits ProbeSession
+
+    Public Sub New()
+        MyBase.New("2.10")
+    End Sub
+End Class
+
+<CollectionDefinition("OldProbeTests")>
+Public Class OldProbeTestsSession
+    Implements ICollectionFixture(Of OldProbeSession)
+End Class
+
+<Collection("OldProbeTests")>
+Public Class OldProbeSnapshotTests
+    Private ReadOnly session As OldProbeSession
+
+    Public Sub New(ByVal session As OldProbeSession)
+        Me.session = session
+    End Sub
+
+    <Fact>
+    Public Sub Snapshot_WritesTheReadingsOfTheNextDataLine()
+        Dim snap As String = Path.Combine(session.ExportFolder, Guid.NewGuid().ToString("N") & ".csv")
+        session.OnUi(Sub() session.Main.savedSettings.SnapshotFileLocation = snap)
+        session.OnUi(Sub() session.Main.TakeaSnapshot.PerformClick())
+        ProbeSession.WaitFor(Function() File.Exists(snap) AndAlso File.ReadAllLines(snap).Length = 2, 10)
+        Dim row As String = File.ReadAllLines(snap)(1)
+        Dim fields() As String = row.Split(","c)
+        Dim n As Integer = session.Scrolled().Length
+        Assert.True(IsDate(fields(0) & " " & fields(1)), row)
+        Assert.All(fields.Skip(2).Take(n), Sub(v) Assert.True(IsNumeric(v), row))
+        Assert.Equal(n + 4, fields.Length)
     End Sub
 End Class
