@@ -1,4 +1,4 @@
-''' <summary>Issue: calibration. Manta2 > Calibrate > "NAME ..." and the CalibrateSubForm against the probe stand-in.</summary>
+''' <summary>Calibration: Manta2 > Calibrate > "NAME ..." and the CalibrateSubForm against the probe stand-in.</summary>
 <Collection("CalibrationTests")>
 Public Class CalibrationTests
     Private ReadOnly session As ProbeSession

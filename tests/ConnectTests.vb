@@ -1,4 +1,4 @@
-''' <summary>Issue: build, start and connect. The program's own Main form against the probe stand-in.</summary>
+''' <summary>Build, start and connect: the program's own Main form against the probe stand-in.</summary>
 <Collection("ConnectTests")>
 Public Class ConnectTests
     Private ReadOnly session As ProbeSession

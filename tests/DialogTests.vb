@@ -1,6 +1,6 @@
 Imports System.Globalization
 
-''' <summary>Issue: the Manta2 menu's dialogs (version, logging set-up, date/time, custom parameters,
+''' <summary>The Manta2 menu's dialogs (version, logging set-up, date/time, custom parameters,
 ''' turbidity wipes, auto shutdown and warm-up times) against the probe stand-in.</summary>
 <Collection("DialogTests")>
 Public Class DialogTests

@@ -1,4 +1,4 @@
-''' <summary>Issue 6: the probe's files, through the program's own menu items and forms.</summary>
+''' <summary>The probe's files, through the program's own menu items and forms.</summary>
 <Collection("FileTests")>
 Public Class FileTests
     Private ReadOnly session As ProbeSession

@@ -1,4 +1,4 @@
-''' <summary>Issue: GPS. PDA > Enable GPS / Show GPS Location... and GPS columns in snapshots, with the GPS stand-in's fix file.</summary>
+''' <summary>GPS: PDA > Enable GPS / Show GPS Location... and GPS columns in snapshots, with the GPS stand-in's fix file.</summary>
 <Collection("GpsTests")>
 Public Class GpsTests
     Private Const FIXFILE As String = "/My Documents/gps.txt"

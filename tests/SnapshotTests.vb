@@ -54,7 +54,7 @@ Friend Module FileDialogAnswer
     End Sub
 End Module
 
-''' <summary>Issue 5: snapshots, through the program's own buttons and forms.</summary>
+''' <summary>Snapshots, through the program's own buttons and forms.</summary>
 <Collection("SnapshotTests")>
 Public Class SnapshotTests
     Private ReadOnly session As ProbeSession
