@@ -41,8 +41,8 @@ Public Class Main
     Private myWriter As StreamWriter
     Public stringOfFilesToGet As String
     Public lastdir As String = ""
-    Private errorNotShown As UShort = 0
-    Private FormClosing As Boolean = False
+    Private errorsShown As UShort = 0
+    Private formIsClosing As Boolean = False
     Public captureIsOn As Boolean = False
     Private threadId As Integer
     Private initCnt As Integer
@@ -51,7 +51,7 @@ Public Class Main
     Private sentKeepAlive As Boolean
     Private needToSendKeepAlive As Boolean
     Private showedViewFile As Boolean
-    Private toCnt As Integer
+    Private quietTickCount As Integer
     Private ViewFile1 As ViewFile
     ''' <summary>
     ''' The command queue, separated by "|". The first entry is the command last sent and still
@@ -80,7 +80,7 @@ Public Class Main
     ''' </summary>
     Private keepReceivedString As String = ""
     Public viewReceivedString As String = ""
-    Private serNumber As String = ""
+    Private versionReply As String = ""
     Private keepInterval As Decimal
     ''' <summary>
     ''' True makes the next data line rebuild the rows of the readings table.
@@ -203,7 +203,7 @@ Public Class Main
         Dim tempControl As Control
         Dim t As Control
         Dim temp As ListView
-        Dim temcol As ColumnHeader
+        Dim column As ColumnHeader
         Try
             myHeight = Screen.PrimaryScreen.Bounds.Height
             myWidth = Screen.PrimaryScreen.Bounds.Width
@@ -254,9 +254,9 @@ Public Class Main
 
                     If tempControl.Name = "ListView1" Then
                         temp = CType(tempControl, ListView)
-                        For Each temcol In temp.Columns
+                        For Each column In temp.Columns
                             ' Column widths scale by the same width factor.
-                            temcol.Width = CInt(temcol.Width * myWidth / 240)
+                            column.Width = CInt(column.Width * myWidth / 240)
                         Next
                     End If
                 Next
@@ -345,7 +345,7 @@ Public Class Main
                 gps.Close()
             End If
         Catch ex As Exception
-            If errorNotShown < 2 Then
+            If errorsShown < 2 Then
                 MessageBox.Show(ex.Message)
             End If
         End Try
@@ -450,31 +450,29 @@ Public Class Main
     ''' therefore gets about 14 seconds to answer.
     ''' </summary>
     Private Sub initTimeoutHandler(ByVal sender As Object, ByVal e As System.EventArgs) Handles initTimeoutTimer.Tick
-        Dim tmp As String
+        Dim portList As String
         Dim port As String
-        Dim portIndex As String
-        Dim fstr As String
         Try
-            tmp = ""
+            portList = ""
             ' check to see if comsettings.txt exists, if so read it (this will overwrite last_used data)
             If File.Exists("\My Documents\comsettings.txt") Then
 
                 ' Only the first line is used. It lists ports separated by commas.
-                tmp = GetFileContents("\My Documents\comsettings.txt")
-                tmp = tmp.Split(Chr(13))(0)
+                portList = GetFileContents("\My Documents\comsettings.txt")
+                portList = portList.Split(Chr(13))(0)
             Else
                 ' No, set default value
-                tmp = "COM1"
+                portList = "COM1"
             End If
 
             If PortsString.Length > 0 Then
                 Array.Clear(PortsString, 0, PortsString.Length)
             End If
-            If tmp.Length > 0 Then
+            If portList.Length > 0 Then
                 ' Trimming the outer commas keeps empty names out of the list: "COM8,COM1," gives
                 ' {"COM8","COM1"}.
-                tmp = tmp.Trim(",")
-                PortsString = Split(tmp, ",")
+                portList = portList.Trim(",")
+                PortsString = Split(portList, ",")
             End If
             If DebugCOM Then
                 MessageBox.Show("Trying ports")
@@ -489,11 +487,11 @@ Public Class Main
                     ' Moves to the entry after currentPort. From "nextport" the first entry is
                     ' taken. From the last entry the result is "nextport", which marks the end of
                     ' a full pass.
-                    For Each portIndex In PortsString
-                        If currentPort = portIndex Then
+                    For Each port In PortsString
+                        If currentPort = port Then
                             currentPort = "nextport"
                         ElseIf currentPort = "nextport" Then
-                            currentPort = portIndex
+                            currentPort = port
                             Exit For
                         End If
                     Next
@@ -507,7 +505,7 @@ Public Class Main
                         CustomMessageBox.autoClose = False
                         If CustomMessageBox.ShowDialog() = Windows.Forms.DialogResult.OK Then
                             Me.Show()
-                            errorNotShown = 0
+                            errorsShown = 0
                             initTimeoutTimer.Enabled = True
                             For Each port In PortsString
                                 currentPort = port
@@ -583,7 +581,7 @@ Public Class Main
                     initCnt = initCnt + 1
                     If mantaPort.IsOpen Then
                         commandsToExecute = "ver"
-                        mantaPort.Write("ver" + Chr(13) + Chr(10))
+                        mantaPort.Write("ver" + vbCrLf)
                         comTimeoutTimer.Enabled = True
 
                     End If
@@ -607,12 +605,12 @@ Public Class Main
                 ToolStripStatusLabel1.Text = "Failed to open " + currentPort
             End If
         Catch e1 As Exception
-            ' Errors count toward the pass limit, and only the first two are shown. errorNotShown
+            ' Errors count toward the pass limit, and only the first two are shown. errorsShown
             ' is reset when the user chooses to retry.
             currentPort = "nextport"
             portOpenCount = portOpenCount + 1
-            If errorNotShown < 2 Then
-                errorNotShown = CUShort(errorNotShown + 1)
+            If errorsShown < 2 Then
+                errorsShown = CUShort(errorsShown + 1)
                 MessageBox.Show(e1.Message)
 
             End If
@@ -629,12 +627,12 @@ Public Class Main
     ''' so a head of the queue left unanswered for its whole interval is sent again.
     ''' </summary>
     Public Sub SendSerialData(ByVal data As String)
-        Dim rcvData As Integer
-        Dim dataStr As String
+        Dim maxWriteLength As Integer
+        Dim remainingData As String
 
         Try
             ' Maximum 512 bytes per write
-            rcvData = 512
+            maxWriteLength = 512
             If data.Length = 0 Then
                 Exit Sub
             End If
@@ -647,14 +645,10 @@ Public Class Main
                 If data.IndexOf("snapshot") <> -1 Then
                     Exit Sub
                 End If
-                If data.IndexOf("scroll") <> -1 Then
-                    dataStr = ""
-                Else
-                    dataStr = ""
-                End If
-                If data.Length > rcvData Then
-                    dataStr = data.Substring(rcvData)
-                    data = data.Substring(0, rcvData)
+                remainingData = ""
+                If data.Length > maxWriteLength Then
+                    remainingData = data.Substring(maxWriteLength)
+                    data = data.Substring(0, maxWriteLength)
                 End If
                 ' Write the serial data
                 If mantaPort.IsOpen Then
@@ -669,7 +663,7 @@ Public Class Main
                         mantaPort.Write(vbCrLf)
                         Me.Close()
                     Else
-                        mantaPort.Write(data + Chr(13) + Chr(10))
+                        mantaPort.Write(data + vbCrLf)
                     End If
                     comTimeoutTimer.Enabled = False
                     comTimeoutTimer.Enabled = True
@@ -679,8 +673,8 @@ Public Class Main
                     ' is.
                     myListener.WriteLine("Cannot write: " + data + ".  No port open.")
                 End If
-                data = dataStr
-            Loop While dataStr.Length > 0
+                data = remainingData
+            Loop While remainingData.Length > 0
         Catch exc As Exception
             HandleError(Me.Name, exc, TRACEONLY)
 
@@ -689,11 +683,11 @@ Public Class Main
 
     ''' <summary>
     ''' Raised on a port thread. BeginInvoke hands the read to the UI thread, so ReceivedString is
-    ''' only touched there. Once exit has started, FormClosing stops new posts.
+    ''' only touched there. Once exit has started, formIsClosing stops new posts.
     ''' </summary>
     Private Sub DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles mantaPort.DataReceived
         Try
-            If FormClosing = False Then
+            If formIsClosing = False Then
                 ListView1.BeginInvoke(New MyDelegate(AddressOf DelegateMethod))
             End If
 
@@ -754,7 +748,7 @@ Public Class Main
             File.Delete(PathName)
         End If
         showedViewFile = False
-        toCnt = 0
+        quietTickCount = 0
         If viewingFiles Then
             If stringOfFilesToGet.IndexOf(" ") <> -1 Then
                 commandsToExecute = ("getfile " + stringOfFilesToGet.Substring(0, stringOfFilesToGet.IndexOf(" ")))
@@ -787,14 +781,14 @@ Public Class Main
 
             ReceivedString += (mantaPort.ReadExisting)
 
-        Catch nb As IO.FileNotFoundException
-            HandleError(Me.Name, nb, TRACEONLY)
+        Catch ex As IO.FileNotFoundException
+            HandleError(Me.Name, ex, TRACEONLY)
 
-        Catch nb1 As TimeoutException
-            nb1 = Nothing
+        Catch ex As TimeoutException
+            ex = Nothing
 
-        Catch ne As Exception
-            HandleError(Me.Name, ne, TRACEONLY)
+        Catch ex As Exception
+            HandleError(Me.Name, ex, TRACEONLY)
 
         End Try
 
@@ -836,17 +830,17 @@ Public Class Main
     ''' </summary>
     Private Sub ExecuteAsyncCommands(ByVal responseFromLastCommand As String)
 
-        Dim temp As String = ""
+        Dim currentCommand As String = ""
         Dim dataArray() As String
         Dim dataStr As String
         Try
             If commandsToExecute.Length > 0 Then
                 If commandsToExecute.IndexOf("|") <> -1 Then
-                    temp = commandsToExecute.Substring(0, commandsToExecute.IndexOf("|"))
+                    currentCommand = commandsToExecute.Substring(0, commandsToExecute.IndexOf("|"))
                 Else
-                    temp = commandsToExecute
+                    currentCommand = commandsToExecute
                 End If
-                temp = temp.ToLower
+                currentCommand = currentCommand.ToLower
                 dataStr = ""
                 ' dataArray is the first reply line split on commas. Several handlers check its
                 ' field count to tell the reply they expect apart from other output.
@@ -859,12 +853,12 @@ Public Class Main
                 ' "delcustomparam" also contains "custom". The "bp" Case matches "bp" anywhere in
                 ' the command.
                 Select Case True
-                    Case temp.IndexOf("circ") = 0
+                    Case currentCommand.IndexOf("circ") = 0
                         Try
                             ' The menu follows the command that was sent unless the reply contains
                             ' "ERR". Data lines that carry circulator status correct it later.
                             If responseFromLastCommand.IndexOf("ERR") = -1 Then
-                                If temp.IndexOf("on") <> -1 Then
+                                If currentCommand.IndexOf("on") <> -1 Then
                                     TurnCirculatorOn.Text = "Circ ON"
                                     circulatorIsOn = True
 
@@ -882,7 +876,7 @@ Public Class Main
                         Catch e As Exception
                             HandleError("circ", e, TRACEONLY)
                         End Try
-                    Case temp.IndexOf("date") = 0, temp.StartsWith("setwipe")
+                    Case currentCommand.IndexOf("date") = 0, currentCommand.StartsWith("setwipe")
                         Try
                             If commandsToExecute.IndexOf("|") <> -1 Then
                                 commandsToExecute = commandsToExecute.Substring(commandsToExecute.IndexOf("|") + 1)
@@ -893,7 +887,7 @@ Public Class Main
                             HandleError("date", e, TRACEONLY)
                         End Try
                         '*****************************************************
-                    Case temp.IndexOf("time") = 0
+                    Case currentCommand.IndexOf("time") = 0
                         Try
                             If commandsToExecute.IndexOf("|") <> -1 Then
                                 commandsToExecute = commandsToExecute.Substring(commandsToExecute.IndexOf("|") + 1)
@@ -904,12 +898,11 @@ Public Class Main
                             HandleError("time", e, TRACEONLY)
                         End Try
                         '*****************************************************
-                    Case temp.IndexOf("sn") = 0
+                    Case currentCommand.IndexOf("sn") = 0
                         Try
                             keepReceivedString = ""
                             ' The serial number is the 8 characters after "SN: ".
-                            Dim sn As Object = responseFromLastCommand.Substring((responseFromLastCommand.IndexOf("SN: ") + "SN: ".Length), 8)
-                            VersionForm.serialNumberString = sn
+                            VersionForm.serialNumberString = responseFromLastCommand.Substring((responseFromLastCommand.IndexOf("SN: ") + "SN: ".Length), 8)
                             If commandsToExecute.IndexOf("|") <> -1 Then
                                 commandsToExecute = commandsToExecute.Substring(commandsToExecute.IndexOf("|") + 1)
                             Else
@@ -921,7 +914,7 @@ Public Class Main
 
                         End Try
                         '*****************************************************
-                    Case temp = "ver"
+                    Case currentCommand = "ver"
                         Try
                             keepReceivedString = ""
                             If responseFromLastCommand.IndexOf("ureka V") <> -1 Then
@@ -930,7 +923,7 @@ Public Class Main
                                 ' Convert.ToDecimal uses the device culture. If the text will not
                                 ' parse, the device is taken to use a comma decimal and to have no
                                 ' circulator status field.
-                                Dim version As Object = responseFromLastCommand.Substring((responseFromLastCommand.IndexOf("ureka V") + "ureka V".Length), 4)
+                                Dim version As String = responseFromLastCommand.Substring((responseFromLastCommand.IndexOf("ureka V") + "ureka V".Length), 4)
                                 Try
                                     initTimeoutTimer.Enabled = False
                                     keepAliveTimer.Enabled = True
@@ -954,8 +947,7 @@ Public Class Main
                                     End Try
                                 End Try
 
-                                serNumber = responseFromLastCommand
-                                Dim resetScrollInterval As Object = True
+                                versionReply = responseFromLastCommand
 
 
                                 ' This is the start-up sequence. It must end with "scroll -on",
@@ -967,7 +959,6 @@ Public Class Main
                                     ' digits.
                                     If x.Text.IndexOf(savedSettings.ScrollInterval.ToString()) <> -1 Then
                                         x.Checked = True
-                                        resetScrollInterval = False
                                     Else
                                         x.Checked = False
                                     End If
@@ -987,7 +978,7 @@ Public Class Main
                         End Try
 
                         '*****************************************************
-                    Case temp = "hdr"
+                    Case currentCommand = "hdr"
                         Try
                             ' Reads keepReceivedString, which the caller clears only after this
                             ' returns, so it holds the full reply. The first line is skipped and
@@ -1046,7 +1037,7 @@ Public Class Main
                             HandleError("hdr", e, TRACEONLY)
                         End Try
                         '*****************************************************
-                    Case temp = "gui -on"
+                    Case currentCommand = "gui -on"
                         Try
                             ' The head is removed only once the reply confirms "on". Otherwise it
                             ' is sent again.
@@ -1062,7 +1053,7 @@ Public Class Main
                             HandleError("gui", exc, TRACEONLY)
                         End Try
                         '*****************************************************
-                    Case temp = "dir"
+                    Case currentCommand = "dir"
                         Try
                             ' A scrolled data line arriving instead of a listing is discarded. The
                             ' head is still removed below.
@@ -1077,20 +1068,20 @@ Public Class Main
                                     UpdateToolStripProgressBar()
 
                                 ElseIf dataArray.Length = 2 Then
-                                    Dim x As String()
-                                    Dim m As Integer
+                                    Dim dirLines As String()
+                                    Dim lineIndex As Integer
 
-                                    x = responseFromLastCommand.Split(Convert.ToChar(13))
+                                    dirLines = responseFromLastCommand.Split(Chr(13))
 
-                                    m = 0
+                                    lineIndex = 0
                                     ' Entries run up to the line containing "*". CAL.LOG is left
                                     ' out of both lists.
-                                    While x(m).IndexOf("*") = -1
-                                        If x(m).IndexOf("CAL.LOG") = -1 Then
-                                            FileForm.AddToFileList(x(m))
-                                            NewMantaLog.AddToExistingFileList(x(m))
+                                    While dirLines(lineIndex).IndexOf("*") = -1
+                                        If dirLines(lineIndex).IndexOf("CAL.LOG") = -1 Then
+                                            FileForm.AddToFileList(dirLines(lineIndex))
+                                            NewMantaLog.AddToExistingFileList(dirLines(lineIndex))
                                         End If
-                                        m += 1
+                                        lineIndex += 1
 
                                     End While
                                     FileForm.ReselectFiles()
@@ -1111,7 +1102,7 @@ Public Class Main
                         End Try
 
                         '*****************************************************
-                    Case temp = "si"
+                    Case currentCommand = "si"
                         Try
                             ' The head is removed only on an empty reply or on a complete sensor
                             ' list with the prompt. Anything else is sent again. hasDepthSensor is
@@ -1141,7 +1132,7 @@ Public Class Main
                             HandleError("si", e, TRACEONLY)
                         End Try
                         '*****************************************************
-                    Case temp.IndexOf("bp") <> -1
+                    Case currentCommand.IndexOf("bp") <> -1
                         Try
                             If commandsToExecute.IndexOf("|") <> -1 Then
                                 commandsToExecute = commandsToExecute.Substring(commandsToExecute.IndexOf("|") + 1)
@@ -1152,7 +1143,7 @@ Public Class Main
                             HandleError("bp", exc, TRACEONLY)
                         End Try
                         '*****************************************************
-                    Case temp.IndexOf("delcustom") <> -1
+                    Case currentCommand.IndexOf("delcustom") <> -1
                         Try
                             If responseFromLastCommand.IndexOf("Param deleted") <> -1 Then
                                 MessageBox.Show("Parameter deleted.", "Success")
@@ -1172,7 +1163,7 @@ Public Class Main
                             HandleError("delcustom", exc, TRACEONLY)
                         End Try
                         '*****************************************************
-                    Case temp.IndexOf("custom") <> -1
+                    Case currentCommand.IndexOf("custom") <> -1
                         Try
                             If responseFromLastCommand.IndexOf("Param created") <> -1 Then
                                 MessageBox.Show("Parameter created.  You can use it in scrolling or logging.", "Success")
@@ -1190,7 +1181,7 @@ Public Class Main
                             HandleError("custom", exc, TRACEONLY)
                         End Try
                         '*****************************************************
-                    Case temp = "p"
+                    Case currentCommand = "p"
                         Try
                             If responseFromLastCommand.StartsWith("*") Then
                                 UpdateToolStripProgressBar()
@@ -1204,7 +1195,7 @@ Public Class Main
                                 Dim k As Integer
                                 ' Each line before the prompt line sets up one graph, and the slot
                                 ' index is the line index.
-                                params = responseFromLastCommand.Split(Convert.ToChar(13))
+                                params = responseFromLastCommand.Split(Chr(13))
                                 k = 0
                                 numberOfSensorParams = 0
                                 Graphs.InitGraphs()
@@ -1244,7 +1235,7 @@ Public Class Main
                             HandleError("p", e, TRACEONLY)
                         End Try
                         '*****************************************************
-                    Case temp.StartsWith("writeparameters")
+                    Case currentCommand.StartsWith("writeparameters")
                         Try
                             ' Any "E" in the reply is treated as failure. The head is removed
                             ' either way.
@@ -1260,7 +1251,7 @@ Public Class Main
                             HandleError("writeparameters", exc, TRACEONLY)
                         End Try
                         '*****************************************************
-                    Case temp.StartsWith("wconfig")
+                    Case currentCommand.StartsWith("wconfig")
                         Try
                             ' Success needs "OK" in the reply. The head is removed either way.
                             If keepReceivedString.IndexOf("OK") = -1 Then
@@ -1275,32 +1266,32 @@ Public Class Main
                             HandleError("wconfig", exc, TRACEONLY)
                         End Try
                         '*****************************************************
-                    Case temp = "p -l"
+                    Case currentCommand = "p -l"
                         Try
                             ' Only a first line with exactly four fields is taken as the parameter
                             ' list. Otherwise the command is sent again.
                             If dataArray.Length = 4 Then
-                                Dim [paramArray]() As String
+                                Dim paramLines() As String
 
                                 ' Calibration entries are rebuilt from this list, and the two
                                 ' fixed items are kept.
                                 InitCalibrateMenu()
                                 SensorInfo.InitParamTable()
 
-                                [paramArray] = responseFromLastCommand.Split(Convert.ToChar(13))
-                                Dim e As Integer = 0
-                                While [paramArray](e).IndexOf(">") = -1
+                                paramLines = responseFromLastCommand.Split(Chr(13))
+                                Dim lineIndex As Integer = 0
+                                While paramLines(lineIndex).IndexOf(">") = -1
 
-                                    [paramArray](e) = [paramArray](e).Replace("_", " ")
-                                    SensorInfo.AddToParamSensorTable([paramArray](e))
+                                    paramLines(lineIndex) = paramLines(lineIndex).Replace("_", " ")
+                                    SensorInfo.AddToParamSensorTable(paramLines(lineIndex))
 
-                                    AddToCalibrateMenu([paramArray](e))
-                                    e += 1
+                                    AddToCalibrateMenu(paramLines(lineIndex))
+                                    lineIndex += 1
                                 End While
                                 SensorInfo.paramSensorTable = SensorInfo.paramSensorTable.Trim(",")
                                 UpdateToolStripProgressBar()
-                                While [paramArray](e).IndexOf(">") = -1
-                                    e += 1
+                                While paramLines(lineIndex).IndexOf(">") = -1
+                                    lineIndex += 1
                                 End While
 
                                 If commandsToExecute.IndexOf("|") <> -1 Then
@@ -1313,7 +1304,7 @@ Public Class Main
                             HandleError("p -l", exc, TRACEONLY)
                         End Try
                         '*****************************************************
-                    Case temp.StartsWith("log")
+                    Case currentCommand.StartsWith("log")
                         Try
                             ' Only a first line with two fields is parsed. The log file name is
                             ' the text inside the first pair of quotes in the second comma field.
@@ -1322,11 +1313,9 @@ Public Class Main
                                 UpdateToolStripProgressBar()
                                 If responseFromLastCommand.IndexOf("logging") <> -1 Then
                                     responseFromLastCommand = responseFromLastCommand.Substring(responseFromLastCommand.IndexOf("logging"))
-                                    Dim readArray() As String = responseFromLastCommand.Split(Convert.ToChar(","))
-                                    Dim nameArray() As String = readArray(1).Split(Convert.ToChar(""""))
-                                    Dim valuesArray() As String = readArray(1).Split(Convert.ToChar(" "))
-                                    Dim nameLength As Integer = 0
-                                    Dim valueOffset As Integer = 0
+                                    Dim readArray() As String = responseFromLastCommand.Split(","c)
+                                    Dim nameArray() As String = readArray(1).Split(""""c)
+                                    Dim valuesArray() As String = readArray(1).Split(" "c)
                                     logFileName = nameArray(1)
                                     If readArray(0).IndexOf("on") <> -1 Then
                                         loggingIsOn = True
@@ -1349,7 +1338,7 @@ Public Class Main
                             HandleError("log", exc, TRACEONLY)
                         End Try
                         '*****************************************************                
-                    Case temp.StartsWith("scroll -on")
+                    Case currentCommand.StartsWith("scroll -on")
                         ' "scroll -on" ends every sequence, so the whole queue is cleared here and
                         ' reaching it marks the probe initialized.
                         commandsToExecute = "" 'done with all commands except scrolling
@@ -1360,9 +1349,9 @@ Public Class Main
                         Thread.Sleep(500)
 
                         Me.Invalidate()
-                    Case temp.StartsWith("scr -on")
+                    Case currentCommand.StartsWith("scr -on")
                         commandsToExecute = ""
-                    Case temp = "scroll -off"
+                    Case currentCommand = "scroll -off"
                         keepReceivedString = ""
                         If commandsToExecute.IndexOf("|") <> -1 Then
                             commandsToExecute = commandsToExecute.Substring(commandsToExecute.IndexOf("|") + 1)
@@ -1376,14 +1365,14 @@ Public Class Main
                             commandsToExecute = ""
                         End If
 
-                    Case temp = "p -del -all"
+                    Case currentCommand = "p -del -all"
                         keepReceivedString = ""
                         If commandsToExecute.IndexOf("|") <> -1 Then
                             commandsToExecute = commandsToExecute.Substring(commandsToExecute.IndexOf("|") + 1)
                         Else
                             commandsToExecute = ""
                         End If
-                    Case temp.StartsWith("delete")
+                    Case currentCommand.StartsWith("delete")
                         If keepReceivedString.IndexOf("uccess") <> -1 Then
 
                             keepReceivedString = ""
@@ -1417,7 +1406,7 @@ Public Class Main
         Catch Exc As Exception
             HandleError(Exc.Message, Exc, LOGASEVENT)
             ' On an error, the command that was being handled is sent again.
-            SendSerialData(temp)
+            SendSerialData(currentCommand)
 
         End Try
     End Sub
@@ -1429,15 +1418,15 @@ Public Class Main
     Public Sub ViewTheFile()
         Try
             If stringOfFilesToGet.Length > 0 Then
-                Dim fileToWrite As String = ""
+                Dim fileToView As String = ""
 
-                fileToWrite = stringOfFilesToGet
+                fileToView = stringOfFilesToGet
                 ViewFile1 = New ViewFile
 
-                ViewFile1.Text = "Viewing " + fileToWrite
+                ViewFile1.Text = "Viewing " + fileToView
                 ViewFile1.Visible = True
 
-                If (Not (fileToWrite = "cal.log")) Then
+                If (Not (fileToView = "cal.log")) Then
                     viewReceivedString = viewReceivedString.Substring(viewReceivedString.IndexOf(Chr(13)) + 1)
                     commandsToExecute = ""
 
@@ -1471,24 +1460,19 @@ Public Class Main
             End If
             If stringOfFilesToGet.Length > 0 Then
                 Dim fileToWrite As String = ""
-                Dim count As Object
                 If stringOfFilesToGet.IndexOf(" ") <> -1 Then
                     fileToWrite = stringOfFilesToGet.Substring(0, stringOfFilesToGet.IndexOf(" "))
                 Else
                     fileToWrite = stringOfFilesToGet
                 End If
                 fileToWrite = fileToWrite.Trim()
-                count = fileToWrite.Length
                 If fileToWrite.IndexOf(Chr(10)) <> -1 Then
                     fileToWrite = fileToWrite.Substring(1)
-                Else
-                    count = fileToWrite.Length
                 End If
-                fileToWrite = (fileToWrite)
                 If ((Not (savedSettings.exportFolderLocation = Nothing)) AndAlso (savedSettings.exportFolderLocation.Length > 0)) Then
                     PathName = (savedSettings.exportFolderLocation + ("\" + savedFileName))
                 End If
-                fileStr = fileToWrite + Chr(13) + Chr(10) + fileStr
+                fileStr = fileToWrite + vbCrLf + fileStr
                 myWriter = New StreamWriter(PathName, True)
                 myWriter.Write(fileStr)
                 myWriter.Flush()
@@ -1569,7 +1553,7 @@ Public Class Main
     ''' box, LOGASEVENT and LOGASEXC included. LOGASQUIT or more also closes the form. Exceptions
     ''' whose message is "No Error" are trace markers and are not written.
     ''' </summary>
-    Public Sub HandleError(ByVal sender As String, ByVal exc As Exception, ByVal errorType As Integer)
+    Public Sub HandleError(ByVal source As String, ByVal exc As Exception, ByVal errorType As Integer)
         Try
             myListener.IndentLevel = myListener.IndentLevel + 1
 
@@ -1580,12 +1564,12 @@ Public Class Main
             Else
 
 
-                myListener.WriteLine(sender + " Error: " + exc.Message + vbCrLf + exc.StackTrace)
+                myListener.WriteLine(source + " Error: " + exc.Message + vbCrLf + exc.StackTrace)
             End If
             myListener.IndentLevel = myListener.IndentLevel - 1
             If errorType >= SHOWMSG Then
 
-                MsgBox(sender + " Error: " + exc.Message + vbCrLf + exc.StackTrace)
+                MsgBox(source + " Error: " + exc.Message + vbCrLf + exc.StackTrace)
 
                 If errorType >= LOGASQUIT Then
                     Me.Close()
@@ -1763,8 +1747,6 @@ Public Class Main
     ''' it is open, and scrolling restarts afterwards.
     ''' </summary>
     Private Sub showFileForm()
-        Dim selected As String()
-        Dim s As String
         fileFormShowing = True
         FileForm.alreadyShowing = False
         commandsToExecute = "scroll -off|dir"
@@ -1788,10 +1770,9 @@ Public Class Main
         Dim ssFName As String = savedSettings.SnapshotFileLocation
 
         Dim ssWriter As StreamWriter
-        Dim newFile As Boolean = False
-        ' newFile holds whether the file already exists, so the header is written only when it
-        ' does not.
-        newFile = File.Exists(ssFName)
+        Dim fileExists As Boolean = False
+        ' The header is written only when the file does not exist yet.
+        fileExists = File.Exists(ssFName)
         ssWriter = New StreamWriter(ssFName, True)
         fileStr = fileStr.Replace("#DATA: ", "")
 
@@ -1816,7 +1797,7 @@ Public Class Main
             End If
         End If
 
-        If Not newFile Then
+        If Not fileExists Then
             'need to add a header line
             If gpsActive Then
                 fileStr = headerLine + "Annotation,UTC Time,Lat,Long" + vbCrLf + fileStr
@@ -1836,7 +1817,6 @@ Public Class Main
     End Sub
 
     Private Sub SetLogFileNameToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetLogFileNameToolStripMenuItem.Click
-        Dim x As DialogResult
         newMantaLogFormShowing = True
 
         If NewMantaLog.ShowDialog() = DialogResult.OK Then
@@ -1888,7 +1868,7 @@ Public Class Main
                 Next
 
                 sensorInput = sensorInput.Trim(",")
-                Me.params = sensorInput.Split(Convert.ToChar(","))
+                Me.params = sensorInput.Split(","c)
                 sensorInput = ("p -del -all|writeparameters " + sensorInput + "|wconfig|p|hdr")
                 ' "scroll -on" without -t still ends the sequence through the "scroll -on"
                 ' handler.
@@ -1913,11 +1893,9 @@ Public Class Main
     ''' </summary>
     Private Sub AddToMainListViewItem(ByVal itemText As String)
         Dim itemAsString As String
-        Dim c As Char
         Dim i As Integer
         If itemText.Length > 0 Then
             ' Take care of leading chars: /t , space
-            c = itemText.Chars(0)
             ' Each Trim strips only its own character from both ends, so the order matters. A line
             ' ending in ">" then CR is cleared of both, but one ending in CR then ">" keeps the
             ' CR.
@@ -1988,7 +1966,6 @@ Public Class Main
     ''' Otherwise thisTime is unchanged.
     ''' </summary>
     Private Function GetTimeFromDialog(ByRef thisTime As DateTime, ByVal titleString As String) As Boolean
-        Dim dr As DialogResult
 
         Try
 
@@ -2089,7 +2066,6 @@ Public Class Main
     End Sub
 
     Private Sub SetBPToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetBPToolStripMenuItem.Click
-        Dim dr As DialogResult
         Try
             If loggingIsOn = True Then
                 If MessageBox.Show("Calibrating bp will turn logging off.  Continue?", "Logging is Active", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = DialogResult.No Then
@@ -2104,9 +2080,8 @@ Public Class Main
             ' While this is set, mainTimer_Tick passes the first line after bpExpected to the
             ' dialog.
             bpFormShowing = True
-            dr = SetBP.ShowDialog()
 
-            If dr = Windows.Forms.DialogResult.OK Then
+            If SetBP.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 ' "BP" lowercases to a head containing "bp", which its handler removes. The queue
                 ' then writes the configuration and restarts scrolling.
                 commandsToExecute = ("BP " + SetBP.BPTextBox.Text + "|wconfig|scroll -on -t " + savedSettings.ScrollInterval.ToString())
@@ -2127,7 +2102,6 @@ Public Class Main
 
 
     Private Sub GraphingToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles GraphingToolStripMenuItem.Click
-        Dim dr As DialogResult
         Try
             If Not Graphs.IsGraphInitialized Then
 
@@ -2147,7 +2121,6 @@ Public Class Main
 #Region "Take a Snapshot"
 
     Private Sub TakeaSnapshot_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TakeaSnapshot.Click, TakeaSnapshotWithAnnotate.Click
-        Dim a As Control
         Try
 
             ' Send snapshot command
@@ -2217,12 +2190,12 @@ Public Class Main
             mantaInitialized = False
 
             If gpsActive Then
-                ' FormClosing stops DataReceived from posting more reads before the port closes.
-                FormClosing = True
+                ' formIsClosing stops DataReceived from posting more reads before the port closes.
+                formIsClosing = True
                 Thread.Sleep(300)
             End If
             If mantaPort.IsOpen Then
-                FormClosing = True
+                formIsClosing = True
                 mantaPort.DiscardInBuffer()
                 mantaPort.DiscardOutBuffer()
                 mantaPort.Close()
@@ -2262,7 +2235,7 @@ Public Class Main
                 File.Delete(PathName)
             End If
             showedViewFile = False
-            toCnt = 0
+            quietTickCount = 0
             ' The "scroll -off" handler sees getfile next and turns on file receiving and viewing.
             commandsToExecute = "scroll -off|getfile " + stringOfFilesToGet
             SendSerialData("scroll -off")
@@ -2293,23 +2266,21 @@ Public Class Main
     End Sub
 
     Private Sub SetMantaTimeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetMantaTimeToolStripMenuItem.Click
-        Dim x As DialogResult
-        Dim dateFromManta As String
-        Dim timeFromManta As String
+        Dim result As DialogResult
         Try
             If loggingIsOn = True Then
                 If MessageBox.Show("Changing Time/Date will affect the active log file and snapshot file.  Continue?", "Logging is Active", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = DialogResult.No Then
                     Exit Sub
                 End If
             End If
-            x = DateTimeSet.ShowDialog()
-            If (x = DialogResult.OK) Or (x = DialogResult.Yes) Then
+            result = DateTimeSet.ShowDialog()
+            If (result = DialogResult.OK) Or (result = DialogResult.Yes) Then
 
                 ' The year box holds the last two digits, and "20" is put in front. Time is set
                 ' before date, then the configuration is written.
-                commandsToExecute = "scroll -off|time " + DateTimeSet.Hour.Text.ToString() + " " + DateTimeSet.Minute.Text.ToString() + " " + DateTimeSet.Second.Text.ToString() + "|date 20" + DateTimeSet.Year.Text.ToString() + " " + DateTimeSet.Month.Text.ToString() + " " + DateTimeSet.Day.Text.ToString() + "|wconfig|scroll -on"
+                commandsToExecute = "scroll -off|time " + DateTimeSet.Hour.Text + " " + DateTimeSet.Minute.Text + " " + DateTimeSet.Second.Text + "|date 20" + DateTimeSet.Year.Text + " " + DateTimeSet.Month.Text + " " + DateTimeSet.Day.Text + "|wconfig|scroll -on"
                 SendSerialData(commandsToExecute.Substring(0, commandsToExecute.IndexOf("|")))
-                If x = DialogResult.Yes Then
+                If result = DialogResult.Yes Then
                     CustomMessageBox.autoClose = True
                     CustomMessageBox.Line1 = "Manta 2 was synched to PC"
                     CustomMessageBox.Line2 = ""
@@ -2409,7 +2380,7 @@ Public Class Main
     End Sub
 
 
-    Private Sub MenuItem4_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
+    Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
 
         GPSForm.ShowDialog()
 
@@ -2445,15 +2416,10 @@ Public Class Main
     ''' buffered lines and the GPS labels are only revisited when more data arrives.
     ''' </summary>
     Private Sub mainTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mainTimer.Tick
-        Dim rcvStringArray As New Char
-        Dim rcvArray(68) As Char
         Dim paramsChanged As Boolean = False
-        Dim version As Decimal
 
         Dim keep As String
         Dim dataArray() As String
-        Dim x As Integer
-        Dim timeString As String
 
 
         If (ReceivedString.Length = 0) And (Not (receivingFiles)) Then
@@ -2502,32 +2468,31 @@ Public Class Main
             End If
         End If
         ReceivedString = ("")
-        Dim gpsUpdated As Boolean = False
         If receivingFiles Then
 
             Try
 
                 ' Long transfers are moved to viewReceivedString in blocks of more than 10000
-                ' characters, which keeps the working buffer short. toCnt restarts because data is
-                ' still flowing.
+                ' characters, which keeps the working buffer short. quietTickCount restarts because
+                ' data is still flowing.
                 If keepReceivedString.Length > 10000 Then
                     viewReceivedString += (keepReceivedString)
                     FileForm.bytesReceived = FileForm.bytesReceived + keepReceivedString.Length
                     FileForm.SetFileLabel()
                     keepReceivedString = ""
                     keepReceivedStringLength = 0
-                    toCnt = 0
+                    quietTickCount = 0
                     Exit Sub
                 End If
                 ' A file counts as finished when the buffer has not grown for more than 30 ticks,
                 ' about 3 seconds at the 100 ms interval. The trims below change only the byte
                 ' count, because viewReceivedString already holds the untrimmed text.
-                If (keepReceivedString.Length = keepReceivedStringLength) And (toCnt > 30) Then
+                If (keepReceivedString.Length = keepReceivedStringLength) And (quietTickCount > 30) Then
 
                     viewReceivedString += keepReceivedString
                     keepReceivedString = keepReceivedString.Trim(" ")
                     keepReceivedString = keepReceivedString.Trim(">")
-                    keepReceivedString = keepReceivedString.Trim(Chr(42))
+                    keepReceivedString = keepReceivedString.Trim("*"c)
                     FileForm.bytesReceived = FileForm.bytesReceived + keepReceivedString.Length
                     FileForm.SetFileLabel()
                     ' A viewed file ends the transfer here. A saved file goes through WriteFile,
@@ -2545,17 +2510,17 @@ Public Class Main
                     FileForm.currentFileNo += 1
                     keepReceivedStringLength = 0
                     viewReceivedString = ""
-                    toCnt = 0
+                    quietTickCount = 0
                     Exit Sub
                 End If
                 If (keepReceivedStringLength = keepReceivedString.Length) Then
 
-                    toCnt += 1
+                    quietTickCount += 1
                     Exit Sub
 
                 End If
                 keepReceivedStringLength = keepReceivedString.Length
-                toCnt = 0
+                quietTickCount = 0
 
             Catch ex As Exception
 
@@ -2609,13 +2574,13 @@ Public Class Main
                                             If (Not File.Exists(ssFName)) Then
                                                 addHeaderLine = False
                                             Else
-                                                Dim ssWriter As FileStream
+                                                Dim ssStream As FileStream
 
-                                                ssWriter = File.OpenRead(ssFName)
-                                                If (ssWriter.Length = 0) Then
+                                                ssStream = File.OpenRead(ssFName)
+                                                If (ssStream.Length = 0) Then
                                                     addHeaderLine = False
                                                 End If
-                                                ssWriter.Close()
+                                                ssStream.Close()
                                             End If
                                             HandleError("Snapshot " + keepReceivedString, New System.Exception("No Error"), TRACEONLY)
 
@@ -2646,9 +2611,9 @@ Public Class Main
                                             ' Ticks that run during the modal dialog can change
                                             ' keepReceivedString, so it is saved here and put back
                                             ' afterwards.
-                                            Dim t As Object = keepReceivedString
+                                            Dim savedReceivedString As String = keepReceivedString
                                             dr = AnnotateForm.ShowDialog()
-                                            keepReceivedString = t
+                                            keepReceivedString = savedReceivedString
                                         End If
                                     End If
                                     keepReceivedString = keepReceivedString.Replace(Chr(10), "")
@@ -2711,7 +2676,7 @@ Public Class Main
 
                                 ' A reply counts as complete once the ">" prompt is in the buffer.
                                 ' The whole buffer goes to the handler and is then dropped.
-                                If keepReceivedString.IndexOf(Convert.ToChar(">")) <> -1 Then
+                                If keepReceivedString.IndexOf(">"c) <> -1 Then
                                     ExecuteAsyncCommands(keepReceivedString)
 
                                     keepReceivedString = ""
@@ -2724,7 +2689,7 @@ Public Class Main
                                 End If
                                 ' A "?" outside "#TEXT" output is taken as a rejected line, so the
                                 ' head of the queue is sent again.
-                                If (keepReceivedString.IndexOf(Convert.ToChar("?")) <> -1) And (keepReceivedString.IndexOf("#TEXT")) = -1 Then
+                                If (keepReceivedString.IndexOf("?"c) <> -1) And (keepReceivedString.IndexOf("#TEXT")) = -1 Then
                                     HandleError("Throwing away " + keepReceivedString, New System.Exception("No Error"), TRACEONLY)
 
                                     ' "*>" happens more than once or rarely for some commands
@@ -2747,7 +2712,7 @@ Public Class Main
                     End If
 
 
-                    If (keepReceivedString.IndexOf(Convert.ToChar("?")) <> -1) And (keepReceivedString.IndexOf("#TEXT")) = -1 Then
+                    If (keepReceivedString.IndexOf("?"c) <> -1) And (keepReceivedString.IndexOf("#TEXT")) = -1 Then
                         HandleError("Throwing away " + keepReceivedString, New System.Exception("No Error"), TRACEONLY)
 
                         ' "*>" happens more than once or rarely for some commands
@@ -2928,8 +2893,7 @@ Public Class Main
                                 If Graphs.IsGraphInitialized Then
                                     paramsChanged = True
 
-                                    Dim [paramArray]() As String
-                                    Dim doubleNum As Decimal = 0
+                                    Dim average As Decimal = 0
                                     Dim fillNum As Integer
                                     Dim i As Integer = 0
 
@@ -2949,17 +2913,17 @@ Public Class Main
 
                                                     If keep.IndexOf(Me.DATADELIMITER) <> -1 Then
 
-                                                        doubleNum = Convert.ToDecimal(keep.Substring(0, keep.IndexOf(Me.DATADELIMITER))) 'doublenum is the current readings
+                                                        average = Convert.ToDecimal(keep.Substring(0, keep.IndexOf(Me.DATADELIMITER))) 'the current reading, averaged below
                                                     Else
-                                                        doubleNum = Convert.ToDecimal(keep)
+                                                        average = Convert.ToDecimal(keep)
                                                     End If
                                                 Catch
                                                     ' An unreadable value becomes 0. It is still stored
                                                     ' in the ring and pulls down later averages.
-                                                    doubleNum = Nothing
+                                                    average = Nothing
                                                 End Try
                                                 'replace it with the average of previous readings if applicable. we push back the older values and push the newest value to the right most position
-                                                Graphs.GraphArray(i).dataSet(Graphs.currentStart) = doubleNum
+                                                Graphs.GraphArray(i).dataSet(Graphs.currentStart) = average
                                                 ' This is the running average of the newest reading
                                                 ' and up to 10 earlier ones. Example: currentStart 2
                                                 ' with readings 10, 11 and 12 gives (12 + 11 + 10) /
@@ -2971,33 +2935,33 @@ Public Class Main
                                                     Else
                                                         fillNum = Graphs.currentStart
                                                     End If
-                                                    For newI As Integer = 1 To fillNum   'let's add the previous 10 readings (fillNum)and take the average
+                                                    For stepsBack As Integer = 1 To fillNum   'let's add the previous 10 readings (fillNum)and take the average
                                                         ' Before the first wrap no slot below 0 is reached.
                                                         ' After the wrap, earlier readings are read from the
                                                         ' top of the ring.
-                                                        If (Graphs.currentStart - newI) < 0 Then 'once the current pointer wraps around the array.. we are picking it up from the latest set
-                                                            doubleNum += Graphs.GraphArray(i).dataSet(Graphs.GraphArray(0).NUMOFPOINTS + 1 + Graphs.currentStart - newI)  'the ring holds NUMOFPOINTS + 1 slots
+                                                        If (Graphs.currentStart - stepsBack) < 0 Then 'once the current pointer wraps around the array.. we are picking it up from the latest set
+                                                            average += Graphs.GraphArray(i).dataSet(Graphs.GraphArray(0).NUMOFPOINTS + 1 + Graphs.currentStart - stepsBack)  'the ring holds NUMOFPOINTS + 1 slots
                                                         Else
-                                                            doubleNum += Graphs.GraphArray(i).dataSet(Graphs.currentStart - newI)
+                                                            average += Graphs.GraphArray(i).dataSet(Graphs.currentStart - stepsBack)
                                                         End If
                                                     Next
-                                                    doubleNum /= (fillNum + 1)
+                                                    average /= (fillNum + 1)
                                                 End If
 
                                                 If keep.IndexOf(Me.DATADELIMITER) <> -1 Then
 
                                                     If parametersChanged Then
                                                         'the very first time we read the param readings, we try to initialize the list view. its values are subsequently being chagned here
-                                                        ListView1.Items.Add(New ListViewItem(New String() {Graphs.GraphArray(i).sensorTitle & ":", keep.Substring(0, keep.IndexOf(Me.DATADELIMITER)), doubleNum.ToString}))
+                                                        ListView1.Items.Add(New ListViewItem(New String() {Graphs.GraphArray(i).sensorTitle & ":", keep.Substring(0, keep.IndexOf(Me.DATADELIMITER)), average.ToString}))
 
                                                     Else
                                                         ListView1.Items(i + 1).SubItems(1).Text = keep.Substring(0, keep.IndexOf(Me.DATADELIMITER))
                                                         ' The average is cut to 5 characters for the narrow
                                                         ' column, so 18.9733 shows as 18.97.
-                                                        If doubleNum.ToString.Length > 5 Then
-                                                            ListView1.Items(i + 1).SubItems(2).Text = doubleNum.ToString.Substring(0, 5)
+                                                        If average.ToString.Length > 5 Then
+                                                            ListView1.Items(i + 1).SubItems(2).Text = average.ToString.Substring(0, 5)
                                                         Else
-                                                            ListView1.Items(i + 1).SubItems(2).Text = doubleNum.ToString
+                                                            ListView1.Items(i + 1).SubItems(2).Text = average.ToString
                                                         End If
                                                     End If
                                                     keep = keep.Substring(keep.IndexOf(Me.DATADELIMITER) + 1)
@@ -3006,14 +2970,14 @@ Public Class Main
 
                                                     If parametersChanged Then
                                                         'the very first time we read the param readings, we try to initialize the list view. its values are subsequently being chagned here
-                                                        ListView1.Items.Add(New ListViewItem(New String() {Graphs.GraphArray(i).sensorTitle & ":", keep, doubleNum.ToString}))
+                                                        ListView1.Items.Add(New ListViewItem(New String() {Graphs.GraphArray(i).sensorTitle & ":", keep, average.ToString}))
 
                                                     Else
                                                         ListView1.Items(i + 1).SubItems(1).Text = keep
-                                                        If doubleNum.ToString.Length > 5 Then
-                                                            ListView1.Items(i + 1).SubItems(2).Text = doubleNum.ToString.Substring(0, 5)
+                                                        If average.ToString.Length > 5 Then
+                                                            ListView1.Items(i + 1).SubItems(2).Text = average.ToString.Substring(0, 5)
                                                         Else
-                                                            ListView1.Items(i + 1).SubItems(2).Text = doubleNum.ToString
+                                                            ListView1.Items(i + 1).SubItems(2).Text = average.ToString
                                                         End If
                                                     End If
                                                     keep = ""
@@ -3092,12 +3056,10 @@ Public Class Main
     End Sub
 
     Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem7.Click
-        Dim n As DialogResult
         ' Set before ShowDialog so Main_Deactivate can stop scrolling while the dialog is open.
         ' The reply handler clears it.
         customParamFormShowing = True
-        n = DelCustomParameter.ShowDialog()
-        If n = DialogResult.OK Then
+        If DelCustomParameter.ShowDialog() = DialogResult.OK Then
             ' delcustomparam is matched by the "delcustom" handler, which must come before
             ' "custom".
             commandsToExecute = "delcustomparam " + DelCustomParameter.paramName + "|scroll -on"
@@ -3109,10 +3071,8 @@ Public Class Main
     End Sub
 
     Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
-        Dim n As DialogResult
         customParamFormShowing = True
-        n = CustomParameter.ShowDialog()
-        If n = DialogResult.OK Then
+        If CustomParameter.ShowDialog() = DialogResult.OK Then
             ' Name and equation are sent separated by a space.
             commandsToExecute = "customparam " + CustomParameter.paramName + " " + CustomParameter.paramEquation + "|scroll -on"
             SendSerialData(commandsToExecute.Substring(0, commandsToExecute.IndexOf("|")))
