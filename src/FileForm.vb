@@ -35,13 +35,9 @@ Public Class FileForm
     Public Sub AddToFileList(ByVal itemToAdd As ListViewItem)
         Try
             Try
-                Dim item As New ListViewItem
-                item = CType(itemToAdd.Clone, ListViewItem)
-                ListView1.Items.Add(item)
+                ListView1.Items.Add(CType(itemToAdd.Clone, ListViewItem))
             Catch ex As Exception
-                Dim item As New ListViewItem
-                item = CType(itemToAdd.Clone, ListViewItem)
-                ListView1.Items.Add(item)
+                ListView1.Items.Add(CType(itemToAdd.Clone, ListViewItem))
             End Try
         Catch ex As Exception
             Main.HandleError(ex.Message, ex, Main.LOGASEVENT)

@@ -38,7 +38,7 @@ Friend Class FolderBrowserDialog1
                ' Skip the \ token.
                If token <> "" Then
                   ' Expand the current node.
-                  AddFolders(CType(currentNode, TreeNode))
+                  AddFolders(currentNode)
                   ' Locate the next node by its text value.
                   For Each nextNode In currentNode.Nodes
                      ' The match is case-sensitive. If no child matches, currentNode stays put and
@@ -53,7 +53,7 @@ Friend Class FolderBrowserDialog1
             Next
             ' At this point, currentNode refers to the selected directory.
             ' Select the directory in the treeview and leave the rest as is
-            treeViewFileStructure.SelectedNode = CType(currentNode, TreeNode)
+            treeViewFileStructure.SelectedNode = currentNode
          End If
       End Set
    End Property
@@ -96,7 +96,7 @@ Friend Class FolderBrowserDialog1
             currentTreeNode.ImageIndex = 2
             currentTreeNode.SelectedImageIndex = 2
          End If
-         tn.Nodes.Add(CType(currentTreeNode, TreeNode))
+         tn.Nodes.Add(currentTreeNode)
 
       Next
       treeViewFileStructure.EndUpdate()

@@ -17,14 +17,12 @@ Public Class Graph
 
 
     Private Sub Graph_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
-        Dim GreenPen As New Pen(Drawing.Color.Black)
-        Dim RedPen As New Pen(Drawing.Color.Green)
-        Dim BpenToScreenRatio As New Pen(Drawing.Color.Red)
+        Dim linePen As New Pen(Drawing.Color.Red)
         Dim GraphBrush As Brush = New SolidBrush(Drawing.Color.White)
         Dim currentScaleUpper As Decimal = 0
         Dim currentScaleLower As Decimal = 0
         Dim NEWvalue As Decimal
-        Dim XX As Decimal
+        Dim currentY As Decimal
         ' Horizontal step per point, e.g. a 135 pixel wide box over 100 points gives 1.35 pixels.
         Dim locationOffset As Decimal = GraphPicture1.Width / NUMOFPOINTS           ' This is used to plot data points across the width of the column.
         Dim currentOffset As Decimal                                                ' As new vertical areas appear this offset increments accordingly to provide the horizontal scroll affect.
@@ -97,9 +95,9 @@ Public Class Graph
                 ' 113, Height 86 and fraction 0.5 give 113 - 43 - 1 = 69.
                 NEWvalue = GraphPicture1.Bottom - (NEWvalue * GraphPicture1.Height) - 1      ' Calculate previous point
 
-                XX = (dataSet(i) - currentScaleLower) / downScale
-                XX = GraphPicture1.Bottom - (XX * GraphPicture1.Height) - 1
-                GraphicMeLine.DrawLine(BpenToScreenRatio, CInt(currentOffset - locationOffset), CInt(NEWvalue), CInt(currentOffset), CInt(XX))
+                currentY = (dataSet(i) - currentScaleLower) / downScale
+                currentY = GraphPicture1.Bottom - (currentY * GraphPicture1.Height) - 1
+                GraphicMeLine.DrawLine(linePen, CInt(currentOffset - locationOffset), CInt(NEWvalue), CInt(currentOffset), CInt(currentY))
                 currentOffset = currentOffset - locationOffset
 
             Next
@@ -114,9 +112,9 @@ Public Class Graph
                     NEWvalue = (dataSet(i) - currentScaleLower) / downScale    ' Always get prev vl scaled
                     NEWvalue = GraphPicture1.Bottom - (NEWvalue * GraphPicture1.Height) - 1      ' Calculate previous point
 
-                    XX = (dataSet((i + 1) Mod (NUMOFPOINTS + 1)) - currentScaleLower) / downScale
-                    XX = GraphPicture1.Bottom - (XX * GraphPicture1.Height) - 1
-                    GraphicMeLine.DrawLine(BpenToScreenRatio, CInt(currentOffset - locationOffset), CInt(NEWvalue), CInt(currentOffset), CInt(XX))
+                    currentY = (dataSet((i + 1) Mod (NUMOFPOINTS + 1)) - currentScaleLower) / downScale
+                    currentY = GraphPicture1.Bottom - (currentY * GraphPicture1.Height) - 1
+                    GraphicMeLine.DrawLine(linePen, CInt(currentOffset - locationOffset), CInt(NEWvalue), CInt(currentOffset), CInt(currentY))
                     currentOffset = currentOffset - locationOffset
 
                 Next
@@ -135,9 +133,7 @@ Public Class Graph
             GraphMinLabel.Text = graphScale(currentScaleLower)
 
         End If
-        GreenPen.Dispose()
-        RedPen.Dispose()
-        BpenToScreenRatio.Dispose()
+        linePen.Dispose()
         GraphBrush.Dispose()
         GraphicMeLine.Dispose()
 
@@ -159,17 +155,17 @@ Public Class Graph
                 ' to 200 and shows as 100.
                 scale = Math.Round(scale)
                 scale = scale / 2
-                Return Math.Round(scale, 1).ToString
+                Return Math.Round(scale, 1)
             ElseIf (scale > 10) Then
                 scale = scale * 4
                 scale = Math.Round(scale)
                 scale = scale / 4
-                Return Math.Round(scale, 2).ToString
+                Return Math.Round(scale, 2)
             Else
                 scale = scale * 8
                 scale = Math.Round(scale)
                 scale = scale / 8
-                Return Math.Round(scale, 3).ToString
+                Return Math.Round(scale, 3)
             End If
         Else
             ' Values of 1000 and above are rounded to a whole number.

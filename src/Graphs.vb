@@ -41,7 +41,7 @@ Public Class Graphs
                         ' An empty string is only logged, leaving scalingFactor at 0.
                         Main.HandleError(nameString, excException, Main.LOGASEXC)
                     End If
-                Catch az As Exception
+                Catch excTrimmed As Exception
                     Try
                         If (scale.Length > 0) Then
                             ' Substring throws when fewer than four characters remain, which lands
@@ -49,9 +49,9 @@ Public Class Graphs
                             scale = scale.Substring(0, 4)
                             GraphArray(index).scalingFactor = Convert.ToDecimal(scale)
                         Else
-                            Main.HandleError(nameString, az, Main.LOGASEXC)
+                            Main.HandleError(nameString, excTrimmed, Main.LOGASEXC)
                         End If
-                    Catch ef As Exception
+                    Catch excFirstFour As Exception
                         ' all else fails default to something else
                         GraphArray(index).scalingFactor = 2
                     End Try
@@ -84,13 +84,13 @@ Public Class Graphs
     End Sub
 
     Public Sub RedrawGraphs()
-        Dim tempGraph As Control
+        Dim childControl As Control
 
         Try
             ' This includes the scroll bar and the button. Each Graph repaint reads the current
             ' shared position.
-            For Each tempGraph In Me.Controls
-                tempGraph.Refresh()         'Refresh ea. status panel
+            For Each childControl In Me.Controls
+                childControl.Refresh()         'Refresh ea. status panel
             Next
         Catch excException As Exception
             Main.HandleError(Me.Name, excException, Main.LOGASEXC)
@@ -99,8 +99,6 @@ Public Class Graphs
 
     Private Sub Graphs_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim X_Factor As Double                 ' This is the percent of the screen needed for intermediate computation.
-        Dim Y_Factor As Double                 ' This is the percent of the screen needed for intermediate computation.
         Const ORG_HEIGHT As Integer = 320      '  This constant overcomes the problem of information lost when using Dimensioned variables.
         Const ORG_WIDTH As Integer = 240       '  Needed to prevent controls from disappearing off edge of HP5500 screen.
 

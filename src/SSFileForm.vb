@@ -22,14 +22,10 @@ Public Class SSFileForm
             ' A failed add is tried once more with a fresh clone, and a second failure is only
             ' logged.
             Try
-                Dim item As New ListViewItem
                 ' The list gets its own copy, so the caller's item is not shared.
-                item = CType(itemToAdd.Clone, ListViewItem)
-                ListView1.Items.Add(item)
+                ListView1.Items.Add(CType(itemToAdd.Clone, ListViewItem))
             Catch ex As Exception
-                Dim item As New ListViewItem
-                item = CType(itemToAdd.Clone, ListViewItem)
-                ListView1.Items.Add(item)
+                ListView1.Items.Add(CType(itemToAdd.Clone, ListViewItem))
             End Try
         Catch ex As Exception
             Main.HandleError(ex.Message, ex, Main.LOGASEVENT)
@@ -56,8 +52,7 @@ Public Class SSFileForm
 
             SaveFileDialog1.Filter = "CSV Files (*.csv)|*.csv|All files (*.*)|*.*"
             SaveFileDialog1.FilterIndex = 0 'we always want to save a named file
-            Dim boo As Boolean = SaveFileDialog1.ShowDialog = DialogResult.OK
-            If boo Then
+            If SaveFileDialog1.ShowDialog = DialogResult.OK Then
                 ' A full path is kept as given, and its export folder is everything before the
                 ' last backslash or slash, so "\Storage\a.csv" gives "\Storage". A bare name is placed
                 ' under "\My Documents".
@@ -103,7 +98,6 @@ Public Class SSFileForm
     Private Sub Delete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button4.Click
         Try
 
-            Dim cnt As Integer = 0
             ' Cancel leaves every file untouched. On OK, each selected row's text is deleted as a
             ' file path.
             If MessageBox.Show("Are you Sure?", "Confirm File Delete.", MessageBoxButtons.OKCancel, _
@@ -113,7 +107,6 @@ Public Class SSFileForm
             Dim i As Integer
             For Each i In ListView1.SelectedIndices
                 Dim row As ListViewItem = ListView1.Items(i)
-                cnt += 1
                 System.IO.File.Delete(row.Text)
             Next
             ListView1.Focus()
@@ -152,17 +145,17 @@ Public Class SSFileForm
         Dim viewForm As New ViewFile
         Dim filename As String
         Dim File As String = ""
-        Dim listFormToLeft As System.IO.StreamReader
+        Dim reader As System.IO.StreamReader
         ' One ViewFile form is reused, so each selected file refills the same form.
         For Each i As Integer In ListView1.SelectedIndices
             Dim row As ListViewItem = ListView1.Items(i)
             filename = row.Text
             Try
                 If filename.Length > 0 Then
-                    listFormToLeft = System.IO.File.OpenText(filename)
-                    File = listFormToLeft.ReadToEnd
+                    reader = System.IO.File.OpenText(filename)
+                    File = reader.ReadToEnd
                     File = File.Replace(Chr(10), "")
-                    listFormToLeft.Close()
+                    reader.Close()
                 End If
             Catch ex As Exception
                 Main.HandleError(Me.Name, ex, Main.LOGASEVENT)

@@ -89,7 +89,7 @@ Public Class SensorInfo
         Dim tempArray As String()
         Dim tempArrayOfSensorInfo As String()
         Dim lvi As ListViewItem
-        Dim lviNZ As ListViewItem
+        Dim checkedItem As ListViewItem
 
         Try
             Try
@@ -140,9 +140,9 @@ Public Class SensorInfo
                             paramsPutIn = paramsPutIn & match.Substring(0, match.IndexOf(",")) & ","
                             ' Sensor fields 4, 6, 5, 1 fill SRF, FW Ver., Port No., Serial #.
                             ' Field 6 comes before 5 to match the column order.
-                            lviNZ = New ListViewItem(New String() {match.Substring(0, match.IndexOf(",")), tempArrayOfSensorInfo(0), tempArrayOfSensorInfo(4), tempArrayOfSensorInfo(6), tempArrayOfSensorInfo(5), tempArrayOfSensorInfo(1)})
-                            lviNZ.Checked = True
-                            ListView1.Items.Add(lviNZ)
+                            checkedItem = New ListViewItem(New String() {match.Substring(0, match.IndexOf(",")), tempArrayOfSensorInfo(0), tempArrayOfSensorInfo(4), tempArrayOfSensorInfo(6), tempArrayOfSensorInfo(5), tempArrayOfSensorInfo(1)})
+                            checkedItem.Checked = True
+                            ListView1.Items.Add(checkedItem)
                             paramPutIn = True
                         End If
                         i = i + 1
@@ -153,9 +153,9 @@ Public Class SensorInfo
                 If paramPutIn = False And match.IndexOf(",") > 0 Then
                     paramsPutIn = paramsPutIn & match.Substring(0, match.IndexOf(",")) & ","
                     ' Put in a checked entry with no detail for custom parameters
-                    lviNZ = New ListViewItem(New String() {match.Substring(0, match.IndexOf(",")), "none"})
-                    lviNZ.Checked = True
-                    ListView1.Items.Add(lviNZ)
+                    checkedItem = New ListViewItem(New String() {match.Substring(0, match.IndexOf(",")), "none"})
+                    checkedItem.Checked = True
+                    ListView1.Items.Add(checkedItem)
                 End If
                 ' Now, put in all the custom parameter entries, those params that
                 ' did not come back from the "connect" search, but exist in the

@@ -26,13 +26,14 @@ Public Class TurbidityWipes
         ColorCurrentButton(CType(sender, Button).Text)
     End Sub
 
-    Sub ColorCurrentButton(ByVal sender As String)
+    Sub ColorCurrentButton(ByVal buttonText As String)
         Try
             For Each ctl As Control In Me.Controls
-                ' Matches any control whose name contains sender. The width test spares Label1,
-                ' 197 wide, when sender is "1". Every non-match is reset, including OK and Cancel.
-                If ctl.Name.IndexOf(sender) <> -1 And ctl.Width < 100 Then
-                    wipeNum = sender
+                ' Matches any control whose name contains buttonText. The width test spares
+                ' Label1, 197 wide, when buttonText is "1". Every non-match is reset, including OK
+                ' and Cancel.
+                If ctl.Name.IndexOf(buttonText) <> -1 And ctl.Width < 100 Then
+                    wipeNum = buttonText
                     ctl.BackColor = Drawing.Color.DarkGray
                     ctl.ForeColor = Drawing.Color.LightGray
                 Else

@@ -19,8 +19,7 @@ Public Class ViewFile
             newline = newline.Trim(Chr(10))
             newline = newline.Trim(Chr(13))
             newline = newline.Trim()
-            Dim temp As String() = newline.Split(",")
-            Me.ListView1.Items.Add(New ListViewItem(temp))
+            Me.ListView1.Items.Add(New ListViewItem(newline.Split(",")))
         Catch ex As Exception
             Main.HandleError(ex.Message, ex, Main.TRACEONLY)
         End Try
@@ -29,7 +28,6 @@ Public Class ViewFile
     Public Sub FillListView(ByVal contents As String)
         Try
             Dim iDATE As Integer = -1
-            Dim lengthOfString As Integer = contents.Length
             linesIndex = 0
             'clear out data
             Me.ListView1.Clear()
