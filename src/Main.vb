@@ -1770,9 +1770,8 @@ Public Class Main
         Dim ssFName As String = savedSettings.SnapshotFileLocation
 
         Dim ssWriter As StreamWriter
-        Dim fileExists As Boolean = False
         ' The header is written only when the file does not exist yet.
-        fileExists = File.Exists(ssFName)
+        Dim fileExists As Boolean = File.Exists(ssFName)
         ssWriter = New StreamWriter(ssFName, True)
         fileStr = fileStr.Replace("#DATA: ", "")
 
